@@ -54,7 +54,7 @@ namespace JALVETOR.Dispensation
     /// </summary>
     ~LicenseKey()
     {
-      if (pKeyGen != null)
+      if (pKeyGen != null && System.Runtime.InteropServices.Marshal.IsComObject(pKeyGen))
       {
         System.Runtime.InteropServices.Marshal.ReleaseComObject(pKeyGen);
         pKeyGen = null;
@@ -69,9 +69,9 @@ namespace JALVETOR.Dispensation
     public int UserNumber
     {
       set {
-        if (pUserNumber < 0)
+        if (value < 0)
           throw new LicenseException("User number must be positive.");
-        if (pUserNumber > 4194303)
+        if (value > 4194303)
           throw new LicenseException("User number must be < 4,194,304 (22-bits).");
         pUserNumber = value;
       }
@@ -90,9 +90,9 @@ namespace JALVETOR.Dispensation
     public int AppCode
     {
       set {
-        if (pAppCode < 0)
+        if (value < 0)
           throw new LicenseException("Application code must be positive.");
-        if (pAppCode > 65535)
+        if (value > 65535)
           throw new LicenseException("Application code must be < 65,535 (16-bit).");
         pAppCode = value;
       }

@@ -182,6 +182,15 @@ namespace JALVETOR.Dispensation
       string purchases = (string) ReadKeyValue("Purchases", null, true);
       if (purchases == null)
         return;
+
+      // Entries are "code,version,name" as SavePurchaseHistory writes them; names may hold spaces.
+      ProductHistory.Clear();
+      foreach (System.Text.RegularExpressions.Match m in System.Text.RegularExpressions.Regex.Matches(
+                 purchases, @"(\d+),(\d+),(.*?)(?= \d+,\d+,|$)"))
+      {
+        int code = int.Parse(m.Groups[1].Value), version = int.Parse(m.Groups[2].Value);
+        ProductHistory.Add(FindProduct(code, version) ?? new Product(m.Groups[3].Value, code, version));
+      }
     }
 
     internal void SaveInstalledFeatures()

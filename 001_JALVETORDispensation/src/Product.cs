@@ -11,6 +11,10 @@ namespace JALVETOR.Dispensation
     private FeatureList pFeatures = new FeatureList();
 
     public Product() {}
+    public Product(string name)
+    {
+      Name = name;
+    }
     /// <summary>
     /// The name may be empty. LicenseKey builds products from code and version alone.
     /// </summary>

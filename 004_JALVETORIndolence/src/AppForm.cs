@@ -14,6 +14,15 @@ namespace JALVETOR.Indolence
         {
             pStorage = AppHelper.Storage;
 
+            //	Hookup up events
+            this.Load += new System.EventHandler(this.HandleFormLoad);
+            this.Closing += new System.ComponentModel.CancelEventHandler(this.HandleFormClosing);
+            this.Resize += new System.EventHandler(this.HandleFormResize);
+        }
+
+        //	By Load the derived form's InitializeComponent has set Name, which the settings are kept under
+        private void HandleFormLoad(object sender, System.EventArgs e)
+        {
             //	Set the form state to the previous value
             FormSettings pos = (FormSettings)Storage.Get("FormSettings\\" + this.Name, null);
             if (pos != null)
@@ -28,15 +37,6 @@ namespace JALVETOR.Indolence
 
             //	Read all the other control state
             ReadControlStates();
-
-            //	Hookup up events
-            this.Closing += new System.ComponentModel.CancelEventHandler(this.HandleFormClosing);
-            this.Resize += new System.EventHandler(this.HandleFormResize);
-        }
-
-        private void HandleFormLoad(object sender, System.EventArgs e)
-        {
-
         }
 
         private void HandleFormClosing(object sender, System.ComponentModel.CancelEventArgs e)

@@ -19,8 +19,8 @@ namespace JALVETOR.Indolence
     }
 
     /// <summary>
-    /// Creates each missing parent key under LocalMachine, one level at a time. The last path
-    /// segment is treated as the value name, so it is never created as a key.
+    /// Creates each missing parent key under LocalMachine, one level at a time, and the base key
+    /// itself. The last path segment is treated as the value name, so it is never created as a key.
     /// </summary>
     RegistryKey GetRegKey(String path)
     {
@@ -39,7 +39,7 @@ namespace JALVETOR.Indolence
         reg.Close();
       }
 
-      return Registry.LocalMachine.OpenSubKey(key.ToString(), true);
+      return Registry.LocalMachine.CreateSubKey(key.ToString());
     }
 
     void ReadSubKey(RegistryKey rootkey, String rootpath)
@@ -58,8 +58,7 @@ namespace JALVETOR.Indolence
           else
             n = Path.Combine(rootpath, subkey);
 
-          // Recurses depth-first, so a value's key is its path relative to the base, built with
-          // Path.Combine and a backslash separator.
+          // Recurses depth-first; each value already carries its full key as its name.
           ReadSubKey(rootkey.OpenSubKey(subkey, false), n);
         }
       }
@@ -68,23 +67,15 @@ namespace JALVETOR.Indolence
       {
         String[] valuenames = rootkey.GetValueNames();
 
+        // Write names each value by its full key, and stored values come back as Set stored them.
         foreach (String valuename in valuenames)
-        {
-          String n;
-
-          if (rootpath == null)
-            n = valuename;
-          else
-            n = Path.Combine(rootpath, valuename);
-
-          Set(n, rootkey.GetValue(valuename, null));
-        }
+          pKeys[valuename] = rootkey.GetValue(valuename, null);
       }
     }
 
     public override void Read()
     {
-      ReadSubKey(GetRegKey(pBasePath), null);
+      ReadSubKey(Registry.LocalMachine.CreateSubKey(pBasePath), null);
     }
 
     public override void Write()

@@ -181,6 +181,7 @@ namespace JALVETOR.Indolence
 
         public void Delete(string keyName)
         {
+            Registry.LocalMachine.DeleteSubKeyTree(pKeyPath + "\\" + keyName, false);
         }
 
         public object GetValue(string keyName, object defValue)

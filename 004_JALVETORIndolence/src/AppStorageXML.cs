@@ -9,9 +9,10 @@ namespace JALVETOR.Indolence
   public class AppStorageXML : AppStorage
   {
     /// <summary>
-    /// Serializable pair, because Hashtable itself cannot be written by XmlSerializer.
+    /// Serializable pair, because Hashtable itself cannot be written by XmlSerializer, which also
+    /// needs the type to be public.
     /// </summary>
-    private class KeyValuePair
+    public class KeyValuePair
     {
       public KeyValuePair() { }
 
@@ -54,9 +55,9 @@ namespace JALVETOR.Indolence
       // A null result, such as when there is no file, leaves the current keys untouched.
       if (kv == null) return;
 
-      // Set adds the object marker around values that are not primitive.
+      // Values come back as Set stored them, objects already inside their markers.
       foreach (KeyValuePair p in kv)
-        Set(p.Key, p.Value);
+        pKeys[p.Key] = p.Value;
     }
 
     public override void Write()

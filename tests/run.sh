@@ -1,0 +1,24 @@
+#!/usr/bin/env bash
+# Builds every part and runs every test project under Mono inside Xvfb.
+# Prints "N passed, N failed" last and exits non-zero on any failure.
+set -u
+cd "$(dirname "$0")/.."
+dotnet build Galleria.slnx -nologo -v q || exit 1
+runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+total=0; failed=0; status=0
+for dll in tests/*/bin/Debug/net48/*Tests.dll; do
+  out=$(cd "$(dirname "$dll")" && MONO_IOMAP=all xvfb-run -a -s "-screen 0 1024x768x24" \
+        mono "$runner" "$(basename "$dll")" -parallel none -noappdomain 2>&1)
+  rc=$?
+  echo "$out"
+  line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
+  [ -n "$line" ] || { status=1; echo "no summary from $dll"; continue; }
+  t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
+  f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
+  e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
+  total=$((total + t)); failed=$((failed + f + e))
+  [ "$rc" -eq 0 ] || status=1
+done
+[ "$failed" -eq 0 ] || status=1
+echo "$((total - failed)) passed, $failed failed"
+exit $status
