@@ -296,7 +296,7 @@ Public Class Gallery
         lvSelected.View = View.LargeIcon
         lvSelected.LargeImageList = imagesSelectedLarge
         ' NXBM is a COM object and is released here once all thumbnails are built.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(NXBM)
+        If System.Runtime.InteropServices.Marshal.IsComObject(NXBM) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(NXBM)
         Busy(False)
     End Sub
     Private Sub SortSourceList()
@@ -435,7 +435,7 @@ Public Class Gallery
         ' index.
         Dim bm As Bitmap = CreateThumbnailImage(GPI.Filename, NXBM, GPI.Rotation)
         imagesSelectedLarge.Images(LI.ImageIndex) = bm
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(NXBM)
+        If System.Runtime.InteropServices.Marshal.IsComObject(NXBM) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(NXBM)
         Project.IsModified = True
         lvSelected.Refresh()
     End Sub

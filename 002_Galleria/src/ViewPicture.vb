@@ -27,7 +27,7 @@ Public Class ViewPicture
       ' straight after.
       pic = System.Drawing.Image.FromHbitmap(New System.IntPtr(img.hBitmap))
       img.Dispose()
-      Marshal.ReleaseComObject(img)
+      If Marshal.IsComObject(img) Then Marshal.ReleaseComObject(img)
     Else
       ' GDI+ keeps the file open while this Bitmap is in use.
       pic = New Bitmap(Filename)
