@@ -4,11 +4,14 @@
 set -u
 cd "$(dirname "$0")/.."
 dotnet build Galleria.slnx -nologo -v q || exit 1
-runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48)
+# Galleria looks for its files beside the program, so the runner runs from the test's own folder.
+mkdir -p "$HOME/Pictures"
 total=0; failed=0; status=0
 for dll in tests/*/bin/Debug/net48/*Tests.dll; do
+  cp "$runner"/xunit.* "$(dirname "$dll")/"
   out=$(cd "$(dirname "$dll")" && MONO_IOMAP=all xvfb-run -a -s "-screen 0 1024x768x24" \
-        mono "$runner" "$(basename "$dll")" -parallel none -noappdomain 2>&1)
+        mono xunit.console.exe "$(basename "$dll")" -parallel none -noappdomain 2>&1)
   rc=$?
   echo "$out"
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)

@@ -63,7 +63,8 @@ Public Class Gallery
             Dim d As New EulaDialog
             d.LicenseFilename = "EULA.txt"
             If d.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-                Me.Close()
+                ' Closed once Load is over: Mono fails on a window closed while it is still being created.
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
                 Return
             Else
                 AppSettings.Current.SetValue("ShownEULA", True)
@@ -97,6 +98,8 @@ Public Class Gallery
     Private Sub Gallery_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Activated
     End Sub
     Private Sub Gallery_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
+        ' Declining the EULA closes the window before any project is loaded, so there is nothing to save.
+        If (Project Is Nothing) Then Return
         ' Pictures must be copied into the project before SaveDefaults writes it to defaults.xml.
         UpdateProjectPictures()
         SaveDefaults()

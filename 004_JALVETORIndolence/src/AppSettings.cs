@@ -314,6 +314,8 @@ namespace JALVETOR.Indolence
 
             int x = GetInt(current + "Left", form.Left);
             int y = GetInt(current + "Top", form.Top);
+            //	As FormSettings.Apply: a start position would move the window away again once shown
+            form.StartPosition = FormStartPosition.Manual;
             form.Location = new Point(x, y);
 
             x = GetInt(current + "Width", form.ClientSize.Width);

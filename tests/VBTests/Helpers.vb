@@ -1,0 +1,159 @@
+Imports System.Reflection
+Imports Microsoft.Win32
+Imports JALVETOR.Indolence
+
+''' <summary>
+''' Drives Galleria's windows from a test: answers modal dialogs as they open, reaches the main
+''' window's private members, and lays out pictures and a clean first start.
+''' </summary>
+Public Module Helpers
+
+    Private Answers As New ArrayList
+
+    ''' <summary>
+    ''' Runs Action on the first visible open form that Match accepts, from a timer, so that it also
+    ''' answers a form shown modally.
+    ''' </summary>
+    Public Sub AnswerWhere(ByVal Match As Func(Of Form, Boolean), ByVal Action As Action(Of Form))
+        Dim tm As New Timer
+        tm.Interval = 50
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms
+                                    If f.Visible AndAlso Match(f) Then
+                                        tm.Stop()
+                                        Action(f)
+                                        Return
+                                    End If
+                                Next
+                            End Sub
+        Answers.Add(tm)
+        tm.Start()
+    End Sub
+
+    Public Sub Answer(Of T As Form)(ByVal Action As Action(Of T))
+        AnswerWhere(Function(f) TypeOf f Is T, Sub(f) Action(CType(f, T)))
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the message box button with the given text and keeps the message in Said.
+    ''' </summary>
+    Public Said As String
+    Public Sub AnswerMessageBox(ByVal ButtonText As String)
+        AnswerWhere(Function(f) f.GetType().Name = "MessageBoxForm", _
+                    Sub(f)
+                        Said = CStr(Field(f, "msgbox_text"))
+                        For Each c As Control In f.Controls
+                            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = ButtonText Then CType(c, Button).PerformClick()
+                        Next
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Lets the window handle what is queued, for about the time given.
+    ''' </summary>
+    Public Sub Pump(Optional ByVal Milliseconds As Integer = 300)
+        Dim Until As Date = Date.Now.AddMilliseconds(Milliseconds)
+        Do While Date.Now < Until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Public Sub Click(ByVal Parent As Control, ByVal Name As String)
+        CType(Parent.Controls.Find(Name, True)(0), Button).PerformClick()
+    End Sub
+
+    Public Function Field(ByVal Obj As Object, ByVal Name As String) As Object
+        Dim t As Type = Obj.GetType()
+        Do
+            Dim fi As FieldInfo = t.GetField(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+            If fi IsNot Nothing Then Return fi.GetValue(Obj)
+            t = t.BaseType
+        Loop
+    End Function
+
+    ''' <summary>
+    ''' Raises a control's event the way Windows Forms does, through its protected On... method.
+    ''' </summary>
+    Public Sub Raise(ByVal Target As Control, ByVal Method As String, ByVal Args As EventArgs)
+        Dim t As Type = Target.GetType()
+        Do Until t.GetMethod(Method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {Args.GetType()}, Nothing) IsNot Nothing
+            t = t.BaseType
+        Loop
+        t.GetMethod(Method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {Args.GetType()}, Nothing).Invoke(Target, New Object() {Args})
+    End Sub
+
+    Public Function Project(ByVal g As Gallery) As GalleryProject
+        Return CType(Field(g, "Project"), GalleryProject)
+    End Function
+
+    Public Function License(ByVal g As Gallery) As AppLicenses
+        Return CType(Field(g, "License"), AppLicenses)
+    End Function
+
+    ''' <summary>
+    ''' As on a machine where Galleria never ran: no settings, licence, defaults or caches.
+    ''' </summary>
+    Public Sub FirstStart()
+        For Each tm As Timer In Answers
+            tm.Stop()
+        Next
+        Answers.Clear()
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\FENLATIX\Galleria", False)
+        Registry.LocalMachine.DeleteSubKeyTree("Software\Sample Vendor\" & _
+            JALVETOR.Mystique.Encryption.Scramble(AppLicenses.MyAppKey, AppLicenses.MyAppSalt), False)
+        For Each Name As String In New String() {"defaults.xml"}
+            File.Delete(Path.Combine(Application.StartupPath, Name))
+        Next
+        For Each Name As String In New String() {"SourceCache", "SelectedCache"}
+            If Directory.Exists(Path.Combine(Application.StartupPath, Name)) Then Directory.Delete(Path.Combine(Application.StartupPath, Name), True)
+        Next
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.MyPictures))
+    End Sub
+
+    ''' <summary>
+    ''' Opens the main window as Sub Main does, accepting the licence agreement if it is asked.
+    ''' </summary>
+    Public Function StartGalleria() As Gallery
+        Answer(Of EulaDialog)(Sub(d) Click(d, "buttonAccept"))
+        Dim g As New Gallery
+        g.Show()
+        Pump()
+        Return g
+    End Function
+
+    ''' <summary>
+    ''' A folder of pictures, each a plain colour: names ending .jpg, .gif, .bmp or .png.
+    ''' </summary>
+    Public Function PictureFolder(ByVal ParamArray Pictures() As Object) As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "galleria-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        For i As Integer = 0 To Pictures.Length - 1 Step 2
+            WritePicture(Path.Combine(Folder, CStr(Pictures(i))), CType(Pictures(i + 1), Color), 120, 90)
+        Next
+        Return Folder
+    End Function
+
+    Public Sub WritePicture(ByVal Filename As String, ByVal Colour As Color, ByVal Width As Integer, ByVal Height As Integer)
+        Using bm As New Bitmap(Width, Height)
+            Using g As Graphics = Graphics.FromImage(bm)
+                g.Clear(Colour)
+            End Using
+            Dim Format As Imaging.ImageFormat = Imaging.ImageFormat.Jpeg
+            Select Case Path.GetExtension(Filename)
+                Case ".gif" : Format = Imaging.ImageFormat.Gif
+                Case ".bmp" : Format = Imaging.ImageFormat.Bmp
+                Case ".png" : Format = Imaging.ImageFormat.Png
+            End Select
+            bm.Save(Filename, Format)
+        End Using
+    End Sub
+
+    Public Function Names(ByVal LV As ListView) As String()
+        Dim Result(LV.Items.Count - 1) As String
+        For i As Integer = 0 To LV.Items.Count - 1
+            Result(i) = LV.Items(i).Text
+        Next
+        Return Result
+    End Function
+End Module
