@@ -7,10 +7,17 @@ dotnet build Galleria.slnx -nologo -v q || exit 1
 runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48)
 # Galleria looks for its files beside the program, so the runner runs from the test's own folder.
 mkdir -p "$HOME/Pictures"
+# A local FTP server for the publishing tests.
+export FTP_TEST_ROOT=$(mktemp -d)
+port=$(/usr/bin/python3 -c 'import socket; s=socket.socket(); s.bind(("127.0.0.1", 0)); print(s.getsockname()[1])')
+export FTP_TEST_HOST=127.0.0.1:$port
+/usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p "$port" -w -d "$FTP_TEST_ROOT" -u galleria -P secret >/dev/null 2>&1 &
+ftp=$!
+trap 'kill $ftp; rm -rf "$FTP_TEST_ROOT"' EXIT
 total=0; failed=0; status=0
 for dll in tests/*/bin/Debug/net48/*Tests.dll; do
   cp "$runner"/xunit.* "$(dirname "$dll")/"
-  out=$(cd "$(dirname "$dll")" && MONO_IOMAP=all xvfb-run -a -s "-screen 0 1024x768x24" \
+  out=$(cd "$(dirname "$dll")" && MONO_IOMAP=all timeout 1200 xvfb-run -a -s "-screen 0 1024x768x24" \
         mono xunit.console.exe "$(basename "$dll")" -parallel none -noappdomain 2>&1)
   rc=$?
   echo "$out"

@@ -47,3 +47,96 @@ Public Class GalleryTests
         g.Close()
     End Sub
 End Class
+
+Public Class SourceAndGalleryTests
+
+    Private Function Pixel(ByVal Images As ImageList, ByVal Item As ListViewItem) As Color
+        Using bm As New Bitmap(Images.Images(Item.ImageIndex))
+            Return bm.GetPixel(40, 30)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub SourceFolderListsPicturesSortsThemAndCachesThumbnails()
+        FirstStart()
+        Dim Folder As String = PictureFolder("b.jpg", Color.Red, "a.gif", Color.Green, "c.bmp", Color.Blue, "d.png", Color.Red)
+        Dim g As Gallery = StartGalleria()
+        g.fileSource.Filename = Folder
+        g.cmnuSourceSortByName.PerformClick()
+        Assert.Equal(New String() {"a.gif", "b.jpg", "c.bmp"}, Names(g.lvSource))
+        Dim Days() As Integer = {2, 3, 1}
+        For i As Integer = 0 To 2
+            CType(g.lvSource.Items(i).Tag, GalleryPictureInfo).Modified = New Date(2020, 1, Days(i))
+        Next
+        g.cmnuSourceSortByDate.PerformClick()
+        Assert.Equal(New String() {"c.bmp", "a.gif", "b.jpg"}, Names(g.lvSource))
+        g.Close()
+        Assert.True(File.Exists(Path.Combine(Application.StartupPath, "defaults.xml")))
+        Assert.Equal(3, Directory.GetFiles(Path.Combine(Application.StartupPath, "SourceCache")).Length)
+
+        ' The next start lists the same folder again, its thumbnails read from the cache.
+        WritePicture(Path.Combine(Folder, "b.jpg"), Color.Blue, 120, 90)
+        g = StartGalleria()
+        Assert.Equal(Folder, g.fileSource.Filename)
+        Dim b As ListViewItem = g.lvSource.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "b.jpg")
+        Assert.True(Pixel(g.imagesSourceLarge, b).R > 200)
+
+        g.mnuFileClear.PerformClick()
+        Assert.False(Directory.Exists(Path.Combine(Application.StartupPath, "SourceCache")))
+        b = g.lvSource.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "b.jpg")
+        Assert.True(Pixel(g.imagesSourceLarge, b).B > 200)
+        g.Close()
+        Assert.True(Directory.Exists(Path.Combine(Application.StartupPath, "SourceCache")))
+    End Sub
+
+    <Fact>
+    Public Sub GalleryListCopiesRenamesCommentsRotatesViewsAndRemoves()
+        FirstStart()
+        Dim Folder As String = PictureFolder("b.jpg", Color.Red, "a.gif", Color.Green, "c.bmp", Color.Blue)
+        Dim g As Gallery = StartGalleria()
+        g.fileSource.Filename = Folder
+        g.cmnuSourceSortByName.PerformClick()
+
+        g.lvSource.Items(0).Selected = True
+        g.buttonCopy.PerformClick()
+        g.cmnuSourceCopyAll.PerformClick()
+        g.lvSource.Items(2).Selected = True
+        Raise(g.lvSource, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal(New String() {"a.gif", "a.gif", "b.jpg", "c.bmp", "c.bmp"}, Names(g.lvSelected))
+
+        g.lvSelected.Items(2).Selected = True
+        Raise(g.lvSelected, "OnAfterLabelEdit", New LabelEditEventArgs(2, "Beach.gif"))
+        Dim Beach As GalleryPictureInfo = CType(g.lvSelected.Items(2).Tag, GalleryPictureInfo)
+        Assert.Equal("Beach.jpg", g.lvSelected.Items(2).Text)
+        Assert.Equal("Beach.jpg", Beach.TargetFilename)
+
+        g.textFileComment.Text = "At the sea"
+        g.lvSelected.Items(0).Selected = True
+        Assert.Equal("", g.textFileComment.Text)
+        g.lvSelected.Items(2).Selected = True
+        Assert.Equal("At the sea", g.textFileComment.Text)
+        Assert.Equal("At the sea", Beach.Comment)
+
+        g.cmnuPictureRotateRight.PerformClick()
+        g.cmnuPictureRotateRight.PerformClick()
+        Assert.Equal(1, Beach.Rotation)
+        g.cmnuPictureRotateLeft.PerformClick()
+        g.cmnuPictureRotateLeft.PerformClick()
+        g.cmnuPictureRotateLeft.PerformClick()
+        Assert.Equal(-1, Beach.Rotation)
+
+        Dim Viewed As Size
+        Answer(Of ViewPictureForm)(Sub(v)
+                                       Viewed = v.pictureBox.Image.Size
+                                       Raise(v.pictureBox, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                   End Sub)
+        g.cmnuPictureView.PerformClick()
+        Assert.Equal(New Size(90, 120), Viewed)
+
+        g.cmnuPictureDelete.PerformClick()
+        Assert.Equal(New String() {"a.gif", "a.gif", "c.bmp", "c.bmp"}, Names(g.lvSelected))
+        g.mnuPictureDeleteAll.PerformClick()
+        Assert.Empty(g.lvSelected.Items)
+        g.Close()
+    End Sub
+End Class
