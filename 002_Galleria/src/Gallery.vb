@@ -869,6 +869,8 @@ Public Class Gallery
         Project.SourcePath = fileSource.Filename
         SaveFileDlg.FileName = Project.Filename
         RemoveAllSelected()
+        ' The emptied gallery goes into the project before it is copied and compared below.
+        UpdateProjectPictures()
         SetCaption()
         ' Make a backup copy of the Project in case the user cancels out
         Dim ProjectClone As New GalleryProject(Project)

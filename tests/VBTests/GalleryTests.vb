@@ -1,3 +1,5 @@
+Imports System.Linq
+Imports System.Collections.Generic
 Imports Microsoft.Win32
 Imports JALVETOR.Indolence
 Imports JALVETOR.Dispensation
@@ -12,7 +14,7 @@ Public Class GalleryTests
                                   Declined = True
                                   Click(d, "buttonDecline")
                               End Sub)
-        Dim g As New Gallery
+        Dim g As Gallery = NewGallery()
         g.Show()
         Pump()
         Assert.True(Declined)
@@ -38,7 +40,7 @@ Public Class GalleryTests
                                   Shown = True
                                   d.Close()
                               End Sub)
-        g = New Gallery
+        g = NewGallery()
         g.Show()
         Pump()
         Assert.False(Shown)
@@ -137,6 +139,104 @@ Public Class SourceAndGalleryTests
         Assert.Equal(New String() {"a.gif", "a.gif", "c.bmp", "c.bmp"}, Names(g.lvSelected))
         g.mnuPictureDeleteAll.PerformClick()
         Assert.Empty(g.lvSelected.Items)
+        g.Close()
+    End Sub
+End Class
+
+Public Class ProjectAndMenuTests
+
+    <Fact>
+    Public Sub ProjectsAreMadeSavedAndOpened()
+        FirstStart()
+        Dim Folder As String = PictureFolder("b.jpg", Color.Red, "a.gif", Color.Green)
+        Dim g As Gallery = StartGalleria()
+        g.fileSource.Filename = Folder
+        Answer(Of WizardDialog)(Sub(w)
+                                    w.Controls.Find("textName", True)(0).Text = "Summer Trip"
+                                    w.Controls.Find("textDescription", True)(0).Text = "Two pictures"
+                                    Click(w, "buttonNext")
+                                End Sub)
+        AnswerMessageBox("No")
+        g.mnuFileNew.PerformClick()
+        Assert.Equal("Summer Trip", Project(g).Name)
+        Assert.Equal("Two pictures", Project(g).Description)
+        Assert.EndsWith(" - Summer Trip", g.Text)
+
+        g.cmnuSourceCopyAll.PerformClick()
+        g.lvSelected.Items(0).Selected = True
+        g.textFileComment.Text = "First"
+        Project(g).FtpPassword = "s3cret"
+        Dim Saved As String = Path.Combine(TempFolder(), "trip.galleria")
+        AnswerFileDialog(CType(Field(g, "SaveFileDlg"), FileDialog), Saved)
+        g.mnuFileSaveAs.PerformClick()
+        Dim Xml As String = File.ReadAllText(Saved)
+        Assert.DoesNotContain("s3cret", Xml)
+        Assert.Contains("<FtpPasswordEncrypted>", Xml)
+        Dim Gallery() As String = Names(g.lvSelected)
+
+        g.mnuPictureDeleteAll.PerformClick()
+        g.fileSource.Filename = PictureFolder("z.jpg", Color.Blue)
+        AnswerFileDialog(CType(Field(g, "OpenFileDlg"), FileDialog), Saved)
+        g.mnuFileOpen.PerformClick()
+        Assert.Equal(Folder, g.fileSource.Filename)
+        Assert.Equal(New String() {"a.gif", "b.jpg"}, Names(g.lvSource).OrderBy(Function(n) n).ToArray())
+        Assert.Equal(Gallery, Names(g.lvSelected))
+        Assert.Equal("First", CType(g.lvSelected.Items(0).Tag, GalleryPictureInfo).Comment)
+        Assert.Equal("s3cret", Project(g).FtpPassword)
+        Assert.EndsWith(" - Summer Trip", g.Text)
+        g.Close()
+    End Sub
+
+    <Fact>
+    Public Sub HelpMenuRegistersAndShowsTheTrial()
+        FirstStart()
+        Dim g As Gallery = StartGalleria()
+        Dim Refusal As String = Nothing
+        Answer(Of JALVETOR.Dispensation.RegistrationDialog)(Sub(d)
+                                                               d.Controls.Find("textUserName", True)(0).Text = "Ann Example"
+                                                               d.Controls.Find("textCode", True)(0).Text = "ABCDE-FGHJK-LMNPQ-RSTUV"
+                                                               Click(d, "buttonRegister")
+                                                               Refusal = d.Controls.Find("labelMessage", True)(0).Text
+                                                               d.Close()
+                                                           End Sub)
+        g.mnuHelpRegister.PerformClick()
+        Assert.StartsWith("Unable to decipher the registration code", Refusal)
+        Assert.False(License(g).IsRegistered)
+
+        CType(License(g).Features("TrialPeriod"), JALVETOR.Dispensation.FeatureSubscription).ActivationDateTime = Date.Now.AddDays(-31)
+        Dim About As String = Nothing
+        Answer(Of AboutDialog)(Sub(d)
+                                   About = d.Registration
+                                   d.Close()
+                               End Sub)
+        g.mnuHelpAbout.PerformClick()
+        Assert.StartsWith("The trial period for this software has expired.", About)
+
+        g.mnuHelpContents.PerformClick()
+        g.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ShortcutsOpenTheWizardsAndSelectAll()
+        FirstStart()
+        Dim g As Gallery = StartGalleria()
+        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red, "a.gif", Color.Green)
+        Raise(g.lvSource, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.A))
+        Assert.Equal(2, g.lvSource.SelectedItems.Count)
+        g.buttonCopy.PerformClick()
+
+        Dim Titles As New List(Of String)
+        Answer(Of WizardDialog)(Sub(w)
+                                    Titles.Add(w.Text)
+                                    Click(w, "buttonCancel")
+                                End Sub)
+        Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.P))
+        Answer(Of WizardDialog)(Sub(w)
+                                    Titles.Add(w.Text)
+                                    Click(w, "buttonCancel")
+                                End Sub)
+        Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.W))
+        Assert.Equal(New String() {"Print Picture Gallery Wizard", "Create Web Gallery Wizard"}, Titles.ToArray())
         g.Close()
     End Sub
 End Class

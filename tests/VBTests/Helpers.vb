@@ -59,6 +59,23 @@ Public Module Helpers
         Loop
     End Sub
 
+    ''' <summary>
+    ''' Types the file name into an open or save dialog and presses its button.
+    ''' </summary>
+    Public Sub AnswerFileDialog(ByVal Dialog As FileDialog, ByVal Filename As String)
+        AnswerWhere(Function(f) f.GetType().Name = "DialogForm", _
+                    Sub(f)
+                        CType(Field(Dialog, "fileNameComboBox"), ComboBox).Text = Filename
+                        CType(Field(Dialog, "openSaveButton"), Button).PerformClick()
+                    End Sub)
+    End Sub
+
+    Public Function TempFolder() As String
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "galleria-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Return Folder
+    End Function
+
     Public Sub Click(ByVal Parent As Control, ByVal Name As String)
         CType(Parent.Controls.Find(Name, True)(0), Button).PerformClick()
     End Sub
@@ -112,11 +129,21 @@ Public Module Helpers
     End Sub
 
     ''' <summary>
+    ''' The main window as Sub Main makes it. Its settings describe Galleria, the program that is
+    ''' started on its own, rather than the test runner that is started here.
+    ''' </summary>
+    Public Function NewGallery() As Gallery
+        Dim g As New Gallery
+        GetType(AppSettings).GetField("pAssembly", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(AppSettings.Current, GetType(Gallery).Assembly)
+        Return g
+    End Function
+
+    ''' <summary>
     ''' Opens the main window as Sub Main does, accepting the licence agreement if it is asked.
     ''' </summary>
     Public Function StartGalleria() As Gallery
         Answer(Of EulaDialog)(Sub(d) Click(d, "buttonAccept"))
-        Dim g As New Gallery
+        Dim g As Gallery = NewGallery()
         g.Show()
         Pump()
         Return g
@@ -126,8 +153,7 @@ Public Module Helpers
     ''' A folder of pictures, each a plain colour: names ending .jpg, .gif, .bmp or .png.
     ''' </summary>
     Public Function PictureFolder(ByVal ParamArray Pictures() As Object) As String
-        Dim Folder As String = Path.Combine(Path.GetTempPath(), "galleria-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Folder)
+        Dim Folder As String = TempFolder()
         For i As Integer = 0 To Pictures.Length - 1 Step 2
             WritePicture(Path.Combine(Folder, CStr(Pictures(i))), CType(Pictures(i + 1), Color), 120, 90)
         Next
