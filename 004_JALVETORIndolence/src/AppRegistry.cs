@@ -25,7 +25,8 @@ namespace JALVETOR.Indolence
     RegistryKey GetRegKey(String path)
     {
       String[] r = path.Split('\\');
-      StringBuilder key = new StringBuilder(pBasePath);
+      // The base path ends in a backslash, which would leave an empty key name before the next one.
+      StringBuilder key = new StringBuilder(pBasePath.TrimEnd('\\'));
 
       // For "a\b\c", this opens or creates base\a and then base\a\b, and returns base\a\b.
       for (int i = 0; i < r.Length - 1; i++)
@@ -75,7 +76,7 @@ namespace JALVETOR.Indolence
 
     public override void Read()
     {
-      ReadSubKey(Registry.LocalMachine.CreateSubKey(pBasePath), null);
+      ReadSubKey(Registry.LocalMachine.CreateSubKey(pBasePath.TrimEnd('\\')), null);
     }
 
     public override void Write()

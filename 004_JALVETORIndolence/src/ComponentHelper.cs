@@ -475,13 +475,14 @@ namespace JALVETOR.Indolence
 
         /// <summary>
         /// Each dependent is detached while it is changed so its own EnabledChanged does not
-        /// re-enter. The explicit recursive call still runs, so links must not form a cycle, or A
-        /// and B would recurse until the stack overflows.
+        /// re-enter. A linked helper already in the same state is skipped, which ends the recursion
+        /// through the two-way links that Link makes.
         /// </summary>
         private void UpdateEnabledState()
         {
             foreach( ComponentHelper ci in LinkedComponents )
             {
+                if( ci.Enabled == Enabled ) continue;
                 ci.RemoveHandlers();
                 ci.Enabled = Enabled;
                 ci.UpdateEnabledState();
@@ -505,6 +506,7 @@ namespace JALVETOR.Indolence
         {
             foreach( ComponentHelper ci in LinkedComponents )
             {
+                if( ci.Checked == Checked ) continue;
                 ci.RemoveHandlers();
                 ci.Checked = Checked;
                 ci.UpdateCheckedState();
