@@ -13,7 +13,9 @@ port=$(/usr/bin/python3 -c 'import socket; s=socket.socket(); s.bind(("127.0.0.1
 export FTP_TEST_HOST=127.0.0.1:$port
 /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p "$port" -w -d "$FTP_TEST_ROOT" -u galleria -P secret >/dev/null 2>&1 &
 ftp=$!
-trap 'kill $ftp; rm -rf "$FTP_TEST_ROOT"' EXIT
+# The tests keep their settings and licences in a registry of their own, never the machine's.
+export MONO_REGISTRY_PATH=$(mktemp -d)
+trap 'kill $ftp; rm -rf "$FTP_TEST_ROOT" "$MONO_REGISTRY_PATH"' EXIT
 total=0; failed=0; status=0
 for dll in tests/*/bin/Debug/net48/*Tests.dll; do
   cp "$runner"/xunit.* "$(dirname "$dll")/"

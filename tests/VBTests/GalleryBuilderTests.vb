@@ -163,4 +163,33 @@ Public Class GalleryBuilderTests
         Assert.Equal(p.Name, Previewed)
         g.Close()
     End Sub
+
+    <Fact>
+    Public Sub ExpiredTrialWritesTheGalleryButKeepsFtpOff()
+        FirstStart()
+        Dim g As Gallery = StartGalleria()
+        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red)
+        g.cmnuSourceCopyAll.PerformClick()
+        CType(License(g).Features("TrialPeriod"), JALVETOR.Dispensation.FeatureSubscription).ActivationDateTime = Date.Now.AddDays(-31)
+        Dim p As GalleryProject = Project(g)
+        p.Pathname = "late" & Guid.NewGuid().ToString("N")
+        p.OutputPath = TempFolder()
+        p.ViewIndex = False
+        p.SendToFtp = True
+        p.FtpHost = Environment.GetEnvironmentVariable("FTP_TEST_HOST")
+        p.FtpUser = "galleria"
+        p.FtpPassword = "secret"
+        Answer(Of WizardDialog)(Sub(w)
+                                    Click(w, "buttonNext")
+                                    Click(w, "buttonNext")
+                                    Click(w, "buttonNext")
+                                End Sub)
+        AnswerMessageBox("No")
+        AnswerMessageBox("OK")
+        g.buttonCreate.PerformClick()
+        Assert.StartsWith("The trial period for this software has expired.", Said)
+        Assert.True(File.Exists(Path.Combine(p.OutputPath, p.Pathname, "index.html")))
+        Assert.False(Directory.Exists(Path.Combine(Environment.GetEnvironmentVariable("FTP_TEST_ROOT"), p.Pathname)))
+        g.Close()
+    End Sub
 End Class

@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Reflection
 Imports Microsoft.Win32
 Imports JALVETOR.Indolence
@@ -39,12 +40,13 @@ Public Module Helpers
     ''' </summary>
     Public Said As String
     Public Sub AnswerMessageBox(ByVal ButtonText As String)
-        AnswerWhere(Function(f) f.GetType().Name = "MessageBoxForm", _
+        Dim ButtonOf As Func(Of Form, Button) = _
+            Function(f) If(f.GetType().Name <> "MessageBoxForm", Nothing, _
+                           CType(Field(f, "buttons"), Button()).FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.Text.Replace("&", "") = ButtonText))
+        AnswerWhere(Function(f) ButtonOf(f) IsNot Nothing, _
                     Sub(f)
                         Said = CStr(Field(f, "msgbox_text"))
-                        For Each c As Control In f.Controls
-                            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = ButtonText Then CType(c, Button).PerformClick()
-                        Next
+                        ButtonOf(f).PerformClick()
                     End Sub)
     End Sub
 
