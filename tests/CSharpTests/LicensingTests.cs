@@ -2,6 +2,8 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using JALVETOR.Dispensation;
+using JALVETOR.Mystique;
+using Microsoft.Win32;
 using Xunit;
 
 namespace Tests
@@ -64,6 +66,11 @@ namespace Tests
       TestLicenses first = new TestLicenses(key);
       Assert.Equal(7, first.Features.Count);
       Assert.False(first.IsLicensed("Registered"));
+      using (RegistryKey stored = Registry.LocalMachine.OpenSubKey(@"Software\Sample Vendor\" + Encryption.Scramble(key, TestLicenses.Salt)))
+      {
+        Assert.Contains(Encryption.Scramble("Features", TestLicenses.Salt), stored.GetValueNames());
+        Assert.DoesNotContain("Features", stored.GetValueNames());
+      }
       first.Features["Prints"].Activate();
 
       TestLicenses second = new TestLicenses(key);
