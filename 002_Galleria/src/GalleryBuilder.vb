@@ -139,7 +139,7 @@ Public Class GalleryBuilder
 
     Private Sub WritePicture(ByVal GPI As GalleryPictureInfo)
         Dim Name As String = PictureName(GPI)
-        Dim Thumb As Integer = ThumbnailSizes(Math.Max(0, Math.Min(3, pProject.ThumbnailSize)))
+        Dim Thumb As Integer = ThumbnailSizes(pProject.ThumbnailSize)
         Dim NXBM As New NIPX.NXBitmap
         NXBM.Load(GPI.Filename, Nothing)
         If Not (GPI.Rotation = 0) Then NXBM.Rotate(90 * GPI.Rotation, 0)
@@ -153,7 +153,7 @@ Public Class GalleryBuilder
     End Sub
 
     Private Sub SavePicture(ByVal NXBM As NIPX.NXBitmap, ByVal RelName As String)
-        NXBM.Save(Path.Combine(OutputPath, RelName), JpegQualities(Math.Max(0, Math.Min(2, pProject.ImageQuality))))
+        NXBM.Save(Path.Combine(OutputPath, RelName), JpegQualities(pProject.ImageQuality))
         pWritten.Add(RelName)
         pSizes(RelName) = New Size(NXBM.Width, NXBM.Height)
     End Sub
