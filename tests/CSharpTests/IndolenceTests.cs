@@ -139,7 +139,8 @@ namespace Tests
       AppHelper.Storage.Set("Note", new Note { Text = "kept", Stars = 2 });
       AppHelper.Finish();
       AppStorageXML next = new AppStorageXML { Filename = file };
-      next.Read();
+      AppHelper.Storage = next;
+      AppHelper.Begin();
       Assert.Equal(5, next.GetInt("Count"));
       Assert.Equal("Galleria", next.GetStr("Name"));
       Assert.Equal("kept", ((Note) next.Get("Note")).Text);
