@@ -37,7 +37,5 @@ namespace JALVETOR.Indolence
     {
       pBar.PerformStep();
     }
-
-    public int Value { get { return pBar.Value; } }
   }
 }

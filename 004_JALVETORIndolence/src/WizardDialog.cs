@@ -67,8 +67,6 @@ namespace JALVETOR.Indolence
       set { pFinishText = value; }
     }
 
-    public int PageIndex { get { return pIndex; } }
-
     private void ShowPage(int index)
     {
       if (index < 0 || index >= pPages.Count)

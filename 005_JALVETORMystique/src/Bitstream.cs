@@ -25,11 +25,7 @@ namespace JALVETOR.Mystique
 
     public int NumBits { get { return pNumBits; } }
 
-    public int Position
-    {
-      get { return pPosition; }
-      set { pPosition = value; }
-    }
+    public int Position { get { return pPosition; } }
 
     /// <summary>
     /// Adds the low 'bits' bits of value. With 32 bits every int, -1 included, reads back as it was.

@@ -138,11 +138,7 @@ Public Class GalleryBuilderTests
         p.FtpRemotePath = "/"
         p.FtpUser = "galleria"
         p.FtpPassword = "secret"
-        Answer(Of WizardDialog)(Sub(w)
-                                    Click(w, "buttonNext")
-                                    Click(w, "buttonNext")
-                                    Click(w, "buttonNext")
-                                End Sub)
+        AnswerWebWizard()
         AnswerMessageBox("No")
         g.buttonCreate.PerformClick()
         Dim Remote As String = Path.Combine(Environment.GetEnvironmentVariable("FTP_TEST_ROOT"), p.Pathname)
@@ -179,11 +175,7 @@ Public Class GalleryBuilderTests
         p.FtpHost = Environment.GetEnvironmentVariable("FTP_TEST_HOST")
         p.FtpUser = "galleria"
         p.FtpPassword = "secret"
-        Answer(Of WizardDialog)(Sub(w)
-                                    Click(w, "buttonNext")
-                                    Click(w, "buttonNext")
-                                    Click(w, "buttonNext")
-                                End Sub)
+        AnswerWebWizard()
         AnswerMessageBox("No")
         AnswerMessageBox("OK")
         g.buttonCreate.PerformClick()

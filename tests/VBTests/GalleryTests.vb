@@ -24,13 +24,7 @@ Public Class GalleryTests
         Assert.True(g.Visible)
         Assert.True(AppSettings.Current.GetBool("ShownEULA", False))
         Assert.Equal(Application.ProductName & " " & AppSettings.Current.Version & " - My Pictures", g.Text)
-        Dim About As String = Nothing
-        Answer(Of AboutDialog)(Sub(d)
-                                   About = d.Registration
-                                   d.Close()
-                               End Sub)
-        g.mnuHelpAbout.PerformClick()
-        Assert.Contains("There are 30 days remaining in the trial period.", About)
+        Assert.Contains("There are 30 days remaining in the trial period.", AboutText(g))
         g.Location = New Point(40, 30)
         g.ClientSize = New Size(900, 600)
         g.Close()
@@ -204,13 +198,7 @@ Public Class ProjectAndMenuTests
         Assert.False(License(g).IsRegistered)
 
         CType(License(g).Features("TrialPeriod"), JALVETOR.Dispensation.FeatureSubscription).ActivationDateTime = Date.Now.AddDays(-31)
-        Dim About As String = Nothing
-        Answer(Of AboutDialog)(Sub(d)
-                                   About = d.Registration
-                                   d.Close()
-                               End Sub)
-        g.mnuHelpAbout.PerformClick()
-        Assert.StartsWith("The trial period for this software has expired.", About)
+        Assert.StartsWith("The trial period for this software has expired.", AboutText(g))
 
         g.mnuHelpContents.PerformClick()
         g.Close()

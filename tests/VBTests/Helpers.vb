@@ -102,6 +102,26 @@ Public Module Helpers
         t.GetMethod(Method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {Args.GetType()}, Nothing).Invoke(Target, New Object() {Args})
     End Sub
 
+    ' Finishes the three pages of the Create Web Gallery Wizard as they are.
+    Public Sub AnswerWebWizard()
+        Answer(Of WizardDialog)(Sub(w)
+                                    Click(w, "buttonNext")
+                                    Click(w, "buttonNext")
+                                    Click(w, "buttonNext")
+                                End Sub)
+    End Sub
+
+    ' The registration text that Help > About shows.
+    Public Function AboutText(ByVal g As Gallery) As String
+        Dim Text As String = Nothing
+        Answer(Of AboutDialog)(Sub(d)
+                                   Text = d.Registration
+                                   d.Close()
+                               End Sub)
+        g.mnuHelpAbout.PerformClick()
+        Return Text
+    End Function
+
     Public Function Project(ByVal g As Gallery) As GalleryProject
         Return CType(Field(g, "Project"), GalleryProject)
     End Function
