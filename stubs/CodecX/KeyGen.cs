@@ -1,7 +1,8 @@
 // Stand-in for the COM key generator CodecX (IKeyGen, KeyGenClass), which can't be had here.
 // Its own key format: user number (22 bits), app code (16), product code (8) and version (5),
 // then the encoded user name, sealed with 32 bits of an HMAC keyed by the salt, written in
-// Base32 in groups of five. A code made with another salt, or mistyped, decodes to no user name.
+// Base32 in groups of five. A code made with another salt, mistyped, or written in any other way
+// than GenerateKey writes it, decodes to no user name.
 using System;
 using System.Runtime.InteropServices;
 using System.Security.Cryptography;
@@ -26,7 +27,9 @@ namespace CodecX
     /// </summary>
     public string EncodeUserName(string userName)
     {
-      string name = string.Join(" ", (userName ?? "").ToUpperInvariant().Split((char[]) null, StringSplitOptions.RemoveEmptyEntries));
+      if (userName == null)
+        userName = "";
+      string name = string.Join(" ", userName.ToUpperInvariant().Split((char[]) null, StringSplitOptions.RemoveEmptyEntries));
       if (name.Length == 0)
         throw new COMException("A user name is required.");
       return name;
@@ -69,9 +72,9 @@ namespace CodecX
       userName = null;
       byte[] raw = new byte[code.Length * 5 / 8];
       int buffer = 0, bits = 0, n = 0;
-      foreach (char c in code.ToUpperInvariant())
+      foreach (char c in code)
       {
-        if (c == '-' || char.IsWhiteSpace(c))
+        if (c == '-')
           continue;
         int v = Alphabet.IndexOf(c);
         if (v < 0)
@@ -95,7 +98,10 @@ namespace CodecX
       appCode = (int) (fields >> 13) & 0xFFFF;
       productCode = (int) (fields >> 5) & 0xFF;
       productVersion = (int) fields & 0x1F;
-      userName = Encoding.UTF8.GetString(raw, 7, n - 11);
+      string name = Encoding.UTF8.GetString(raw, 7, n - 11);
+      // Only the code exactly as written: dashes in their places, and no other padding bits.
+      if (GenerateKey(salt, userNumber, name, appCode, productCode, productVersion) == code)
+        userName = name;
     }
 
     private static void Append(StringBuilder sb, char c)

@@ -121,6 +121,11 @@ namespace Tests
 
       lic.Purchase("Ann", good);
       Assert.Equal("This registration code has already been used.", Refusal("Ann", good));
+      // The same code in another spelling, or with its last character changed, is no code at all.
+      const string alphabet = "ABCDEFGHJKLMNPQRSTUVWXYZ23456789";
+      foreach (string typed in new[] { good.ToLowerInvariant(), good.Replace("-", ""), good.Replace("-", " "),
+                                       good.Substring(0, good.Length - 1) + alphabet[alphabet.IndexOf(good[good.Length - 1]) ^ 1] })
+        Assert.StartsWith("Unable to decipher", Refusal("Ann", typed));
       Assert.Equal("This application has already been licensed to a different user name.", Refusal("Bob", TestLicenses.MakeCode("Bob", 1, 2)));
       Assert.Equal("This application has already been licensed to a different user number.", Refusal("Ann", TestLicenses.MakeCode("Ann", 2, 2)));
       Assert.IsType<LicenseException>(Assert.ThrowsAny<Exception>(() => lic.Purchase("Ann", "")));
