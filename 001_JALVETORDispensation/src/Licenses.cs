@@ -189,7 +189,10 @@ namespace JALVETOR.Dispensation
                  purchases, @"(\d+),(\d+),(.*?)(?= \d+,\d+,|$)"))
       {
         int code = int.Parse(m.Groups[1].Value), version = int.Parse(m.Groups[2].Value);
-        ProductHistory.Add(FindProduct(code, version) ?? new Product(m.Groups[3].Value, code, version));
+        Product product = FindProduct(code, version);
+        if (product == null)
+          product = new Product(m.Groups[3].Value, code, version);
+        ProductHistory.Add(product);
       }
     }
 

@@ -11,7 +11,9 @@ namespace JALVETOR.Dispensation
   public class RegistrationDialog : Form
   {
     private Licenses pLicenses;
+    private Label labelUserName = new Label();
     private TextBox textUserName = new TextBox();
+    private Label labelCode = new Label();
     private TextBox textCode = new TextBox();
     private Label labelMessage = new Label();
     private Button buttonRegister = new Button();
@@ -26,11 +28,15 @@ namespace JALVETOR.Dispensation
       StartPosition = FormStartPosition.CenterParent;
       ClientSize = new Size(400, 170);
 
-      Controls.Add(new Label { Text = "User name:", Location = new Point(10, 14), AutoSize = true });
+      labelUserName.Text = "User name:";
+      labelUserName.Location = new Point(10, 14);
+      labelUserName.AutoSize = true;
       textUserName.Name = "textUserName";
       textUserName.SetBounds(130, 10, 260, 20);
       textUserName.Text = licenses.UserName;
-      Controls.Add(new Label { Text = "Registration code:", Location = new Point(10, 44), AutoSize = true });
+      labelCode.Text = "Registration code:";
+      labelCode.Location = new Point(10, 44);
+      labelCode.AutoSize = true;
       textCode.Name = "textCode";
       textCode.SetBounds(130, 40, 260, 20);
       labelMessage.Name = "labelMessage";
@@ -44,7 +50,7 @@ namespace JALVETOR.Dispensation
       buttonCancel.Text = "Cancel";
       buttonCancel.SetBounds(306, 132, 84, 26);
       buttonCancel.DialogResult = DialogResult.Cancel;
-      Controls.AddRange(new Control[] { textUserName, textCode, labelMessage, buttonRegister, buttonCancel });
+      Controls.AddRange(new Control[] { labelUserName, textUserName, labelCode, textCode, labelMessage, buttonRegister, buttonCancel });
       AcceptButton = buttonRegister;
       CancelButton = buttonCancel;
     }

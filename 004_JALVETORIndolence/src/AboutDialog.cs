@@ -32,13 +32,18 @@ namespace JALVETOR.Indolence
       pRegistration.SetBounds(10, 42, 380, 90);
       pLink.Name = "linkURL";
       pLink.SetBounds(10, 136, 380, 20);
-      pLink.LinkClicked += delegate { Process.Start(pLink.Text); };
+      pLink.LinkClicked += new LinkLabelLinkClickedEventHandler(pLink_LinkClicked);
       Button ok = new Button();
       ok.Text = "OK";
       ok.SetBounds(306, 164, 84, 26);
       ok.DialogResult = DialogResult.OK;
       Controls.AddRange(new Control[] { pProduct, pRegistration, pLink, ok });
       AcceptButton = CancelButton = ok;
+    }
+
+    private void pLink_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
+    {
+      Process.Start(pLink.Text);
     }
 
     public string URL

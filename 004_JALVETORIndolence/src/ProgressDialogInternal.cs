@@ -28,9 +28,14 @@ namespace JALVETOR.Indolence
         Button cancel = new Button();
         cancel.Text = "Cancel";
         cancel.SetBounds(235, 42, 75, 24);
-        cancel.Click += delegate { DialogResult = DialogResult.Cancel; };
+        cancel.Click += new EventHandler(cancel_Click);
         Controls.Add(cancel);
       }
+    }
+
+    private void cancel_Click(object sender, EventArgs e)
+    {
+      DialogResult = DialogResult.Cancel;
     }
 
     public void Increment()

@@ -37,7 +37,7 @@ namespace JALVETOR.Indolence
       pBack.Name = "buttonBack";
       pBack.Text = "< &Back";
       pBack.SetBounds(340, 432, 84, 26);
-      pBack.Click += delegate { ShowPage(pIndex - 1); };
+      pBack.Click += new EventHandler(HandleBack);
       pNext.Name = "buttonNext";
       pNext.SetBounds(428, 432, 84, 26);
       pNext.Click += new EventHandler(HandleNext);
@@ -47,7 +47,7 @@ namespace JALVETOR.Indolence
       pCancel.DialogResult = DialogResult.Cancel;
       Controls.AddRange(new Control[] { pSidebar, pTitle, pPanel, pBack, pNext, pCancel });
       CancelButton = pCancel;
-      Load += delegate { ShowPage(0); };
+      Load += new EventHandler(HandleLoad);
     }
 
     public Image SidebarImage
@@ -80,6 +80,16 @@ namespace JALVETOR.Indolence
       pBack.Enabled = index > 0;
       pNext.Text = (index == pPages.Count - 1) ? FinishText : "&Next >";
       page.Page.Focus();
+    }
+
+    private void HandleLoad(object sender, EventArgs e)
+    {
+      ShowPage(0);
+    }
+
+    private void HandleBack(object sender, EventArgs e)
+    {
+      ShowPage(pIndex - 1);
     }
 
     private void HandleNext(object sender, EventArgs e)

@@ -43,7 +43,9 @@ namespace JALVETOR.Mystique
     /// </summary>
     public void Add(string text)
     {
-      byte[] data = Encoding.UTF8.GetBytes(text ?? "");
+      if (text == null)
+        text = "";
+      byte[] data = Encoding.UTF8.GetBytes(text);
       Add(data.Length, 16);
       foreach (byte b in data)
         Add(b, 8);

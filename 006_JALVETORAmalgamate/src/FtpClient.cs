@@ -68,8 +68,10 @@ namespace JALVETOR.Amalgamate
         using (FtpWebResponse response = (FtpWebResponse) request.GetResponse())
           response.GetResponseStream().CopyTo(Stream.Null);
       }
-      catch (Exception ex) when (ex is WebException || ex is UriFormatException || ex is IOException)
+      catch (Exception ex)
       {
+        if (!(ex is WebException || ex is UriFormatException || ex is IOException))
+          throw;
         throw new FtpException(ex.Message);
       }
     }

@@ -28,9 +28,11 @@ namespace Tests
       Assert.Equal(15, back.ReadBits(4));
       Assert.Equal(back.NumBits, back.Position);
 
-      string plain = Base64.Encode(bs);
-      try { Assert.NotEqual(plain, Encryption.DecryptText(stored, "salt-two")); }
+      // Another salt can't read it back: the decryption fails, or gives other text.
+      string plain = Base64.Encode(bs), withOtherSalt = null;
+      try { withOtherSalt = Encryption.DecryptText(stored, "salt-two"); }
       catch (CryptographicException) { }
+      Assert.NotEqual(plain, withOtherSalt);
 
       Assert.Equal(Encryption.Scramble("Features", "salt-one"), Encryption.Scramble("Features", "salt-one"));
       Assert.NotEqual(Encryption.Scramble("Features", "salt-one"), Encryption.Scramble("Features", "salt-two"));
