@@ -7,6 +7,11 @@ dotnet build Galleria.slnx -nologo -v q || exit 1
 runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48)
 # Galleria looks for its files beside the program, so the runner runs from the test's own folder.
 mkdir -p "$HOME/Pictures"
+# A printer for printing and its preview: CUPS with a PDF queue (cups-pdf) as the default.
+(pgrep -x cupsd || cupsd) >/dev/null 2>&1 || true
+for i in 1 2 3 4 5 6 7 8 9 10; do lpstat -r 2>/dev/null | grep -q "scheduler is running" && break; sleep 1; done
+lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
+lpoptions -d PDF >/dev/null
 # A local FTP server for the publishing tests.
 export FTP_TEST_ROOT=$(mktemp -d)
 port=$(/usr/bin/python3 -c 'import socket; s=socket.socket(); s.bind(("127.0.0.1", 0)); print(s.getsockname()[1])')

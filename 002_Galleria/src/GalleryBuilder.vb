@@ -23,6 +23,9 @@ Public Class GalleryBuilder
     ' Files written so far, relative to OutputPath with "/" between folders, and picture sizes.
     Private pWritten As New ArrayList
     Private pSizes As New Hashtable
+    ' The pictures being printed, and the first one the next page prints.
+    Private pPrintPictures() As GalleryPictureInfo
+    Private pNextPicture As Integer = 0
 
     Public Sub New(ByVal Project As GalleryProject)
         pProject = Project
@@ -132,6 +135,13 @@ Public Class GalleryBuilder
         Return ""
     End Function
 
+    ' An address written on a page Prefix below the gallery's folder: a relative one is led back,
+    ' e.g. "gallery.css" gives "../gallery.css"; one from the root or with a scheme ("http:") stays.
+    Private Function FromPage(ByVal Url As String, ByVal Prefix As String) As String
+        If Url.StartsWith("/") Or Url.Contains(":") Then Return Url
+        Return Prefix & Url
+    End Function
+
     Private Function IndexLink() As String
         If pProject.HideExtensions Then Return "../"
         Return "index.html"
@@ -166,12 +176,12 @@ Public Class GalleryBuilder
         Return String.Format("face=""{0}"" color=""{1}""", pProject.FontName, HtmlColor(pProject.ForeColor))
     End Function
 
-    Private Function StartPage(ByVal RelFile As String, ByVal Title As String) As HtmlStreamWriter
+    Private Function StartPage(ByVal RelFile As String, ByVal Title As String, ByVal Prefix As String) As HtmlStreamWriter
         Dim Filename As String = Path.Combine(OutputPath, RelFile)
         Directory.CreateDirectory(Path.GetDirectoryName(Filename))
         Dim html As New HtmlStreamWriter(Filename)
         Dim Sheet As String = Nothing
-        If pProject.StyleSheet <> "" Then Sheet = pProject.StyleSheet
+        If pProject.StyleSheet <> "" Then Sheet = FromPage(pProject.StyleSheet, Prefix)
         html.WriteHead(Title, Sheet)
         html.StartBody(String.Format("bgcolor=""{0}"" text=""{1}"" link=""{1}"" vlink=""{1}""", _
                                      HtmlColor(pProject.BackColor), HtmlColor(pProject.ForeColor)))
@@ -179,9 +189,9 @@ Public Class GalleryBuilder
         Return html
     End Function
 
-    Private Sub EndPage(ByVal html As HtmlStreamWriter)
+    Private Sub EndPage(ByVal html As HtmlStreamWriter, ByVal Prefix As String)
         If pProject.ReturnURL <> "" Then
-            html.WriteP(String.Format("<a href=""{0}"">{1}</a>", pProject.ReturnURL, pProject.ReturnText), "center", FontParams())
+            html.WriteP(String.Format("<a href=""{0}"">{1}</a>", FromPage(pProject.ReturnURL, Prefix), pProject.ReturnText), "center", FontParams())
         End If
         html.EndBody()
         html.Close()
@@ -205,7 +215,7 @@ Public Class GalleryBuilder
 
     Private Sub WriteHtml(ByVal Pics() As GalleryPictureInfo)
         Dim Cols As Integer = Math.Max(1, pProject.NumColumns)
-        Dim html As HtmlStreamWriter = StartPage("index.html", pProject.Name)
+        Dim html As HtmlStreamWriter = StartPage("index.html", pProject.Name, "")
         html.WriteH1(pProject.Name, "center")
         html.WriteP(pProject.Description, "center", FontParams())
         html.StartTag("table", "align=""center"" cellpadding=""8""")
@@ -222,7 +232,7 @@ Public Class GalleryBuilder
         If pProject.Slideshow Then
             html.WriteP(String.Format("<a href=""{0}"">View Slideshow</a>", PageLink("slideshow")), "center", FontParams())
         End If
-        EndPage(html)
+        EndPage(html, "")
 
         If pProject.NavButtons Then
             For Each Button As String In New String() {"previous.gif", "index.gif", "next.gif"}
@@ -234,7 +244,7 @@ Public Class GalleryBuilder
         End If
 
         For i As Integer = 0 To Pics.Length - 1
-            html = StartPage(PageFile(PageBase(Pics(i))), pProject.Name & " - " & PictureName(Pics(i)))
+            html = StartPage(PageFile(PageBase(Pics(i))), pProject.Name & " - " & PictureName(Pics(i)), Up())
             html.WriteH2(pProject.Name, "center")
             html.StartTag("div", "align=""center""")
             WriteImage(html, Up(), PictureName(Pics(i)))
@@ -245,7 +255,7 @@ Public Class GalleryBuilder
             WriteLink(html, IndexLink(), pProject.IndexText, "index.gif")
             If i < Pics.Length - 1 Then WriteLink(html, Up() & PageLink(PageBase(Pics(i + 1))), pProject.NextText, "next.gif")
             html.EndP()
-            EndPage(html)
+            EndPage(html, Up())
         Next
 
         If pProject.Slideshow Then WriteSlideshow(Pics)
@@ -253,7 +263,7 @@ Public Class GalleryBuilder
 
     ' One page that shows every picture in turn, four seconds each.
     Private Sub WriteSlideshow(ByVal Pics() As GalleryPictureInfo)
-        Dim html As HtmlStreamWriter = StartPage(PageFile("slideshow"), pProject.Name & " - Slideshow")
+        Dim html As HtmlStreamWriter = StartPage(PageFile("slideshow"), pProject.Name & " - Slideshow", Up())
         html.WriteH2(pProject.Name, "center")
         html.StartTag("div", "align=""center""")
         html.WriteLine("<img name=""slide"" src=""{0}"">", Up() & PictureName(Pics(0)))
@@ -275,7 +285,7 @@ Public Class GalleryBuilder
         html.StartP("center")
         html.WriteLine("<a href=""{0}"">{1}</a>", IndexLink(), pProject.IndexText)
         html.EndP()
-        EndPage(html)
+        EndPage(html, Up())
     End Sub
 
     Private Sub Upload()
@@ -308,48 +318,58 @@ Public Class GalleryBuilder
     End Sub
 
     ''' <summary>
-    ''' NumPrintColumns pictures a row, as many rows a page as fit, the title above the first.
+    ''' NumPrintColumns pictures a row, as many rows a page as fit, the title and description above
+    ''' the first.
     ''' </summary>
     Friend Function CreatePrintDocument(ByVal Items As ListView.ListViewItemCollection) As PrintDocument
-        Dim Pics() As GalleryPictureInfo = PictureList(Items)
+        pPrintPictures = PictureList(Items)
         Dim Doc As New PrintDocument
-        Dim NextPicture As Integer = 0
         Doc.DocumentName = pProject.Name
         Doc.DefaultPageSettings.Landscape = (pProject.PrintOrientation = 1)
-        AddHandler Doc.BeginPrint, Sub(s, e) NextPicture = 0
-        AddHandler Doc.PrintPage, Sub(s, e) PrintPage(e, Pics, NextPicture)
+        AddHandler Doc.BeginPrint, AddressOf Doc_BeginPrint
+        AddHandler Doc.PrintPage, AddressOf Doc_PrintPage
         Return Doc
     End Function
 
-    Private Sub PrintPage(ByVal e As PrintPageEventArgs, ByVal Pics() As GalleryPictureInfo, ByRef NextPicture As Integer)
+    Private Sub Doc_BeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs)
+        pNextPicture = 0
+    End Sub
+
+    Private Sub Doc_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
+        Dim Pics() As GalleryPictureInfo = pPrintPictures
         Dim Area As Rectangle = e.MarginBounds
         Dim TextFont As New Font(pProject.PrintFontName, 10)
         Dim Centred As New StringFormat
         Centred.Alignment = StringAlignment.Center
         Dim Top As Single = Area.Top
-        If pProject.PrintCaptions And NextPicture = 0 Then
+        If pProject.PrintCaptions And pNextPicture = 0 Then
             Dim TitleFont As New Font(pProject.PrintFontName, 18, FontStyle.Bold)
             e.Graphics.DrawString(pProject.Name, TitleFont, Brushes.Black, New RectangleF(Area.Left, Top, Area.Width, TitleFont.GetHeight(e.Graphics) * 2), Centred)
             Top += TitleFont.GetHeight(e.Graphics) * 2
+            If pProject.Description <> "" Then
+                e.Graphics.DrawString(pProject.Description, TextFont, Brushes.Black, Area.Left + Area.Width / 2, Top, Centred)
+                Top += e.Graphics.MeasureString(pProject.Description, TextFont).Height + TextFont.GetHeight(e.Graphics)
+            End If
         End If
         Dim Cols As Integer = Math.Max(1, pProject.NumPrintColumns)
         Dim Lines As Integer = 0
         If pProject.PrintCaptions Then Lines += 1
-        If pProject.PrintDetails Then Lines += 2
+        If pProject.PrintCaptions And pProject.PrintDetails Then Lines += 2
         Dim CellWidth As Single = CSng(Area.Width / Cols)
         Dim CellHeight As Single = CellWidth + Lines * TextFont.GetHeight(e.Graphics)
         Dim Rows As Integer = Math.Max(1, CInt(Math.Floor((Area.Bottom - Top) / CellHeight)))
         For Row As Integer = 0 To Rows - 1
             For Col As Integer = 0 To Cols - 1
-                If NextPicture >= Pics.Length Then Exit For
-                PrintPicture(e.Graphics, Pics(NextPicture), Area.Left + Col * CellWidth, Top + Row * CellHeight, CellWidth, TextFont, Centred)
-                NextPicture += 1
+                If pNextPicture >= Pics.Length Then Exit For
+                PrintPicture(e.Graphics, Pics(pNextPicture), Area.Left + Col * CellWidth, Top + Row * CellHeight, CellWidth, TextFont, Centred)
+                pNextPicture += 1
             Next
         Next
-        e.HasMorePages = (NextPicture < Pics.Length)
+        e.HasMorePages = (pNextPicture < Pics.Length)
     End Sub
 
-    ' A picture fitted into a square cell, with its caption and details below it.
+    ' A picture fitted into a square cell, with its caption below it and the details under that. The
+    ' text is drawn at a point, centred under the cell.
     Private Sub PrintPicture(ByVal g As Graphics, ByVal GPI As GalleryPictureInfo, ByVal Left As Single, ByVal Top As Single, _
                              ByVal Width As Single, ByVal TextFont As Font, ByVal Centred As StringFormat)
         Dim Pad As Single = Width / 20
@@ -371,11 +391,9 @@ Public Class GalleryBuilder
         If pProject.PrintCaptions Then
             Dim Caption As String = GPI.Comment
             If Caption = "" Then Caption = GPI.TargetFilename
-            g.DrawString(Caption, TextFont, Brushes.Black, New RectangleF(Left, TextTop, Width, TextFont.GetHeight(g)), Centred)
+            g.DrawString(Caption, TextFont, Brushes.Black, Left + Width / 2, TextTop, Centred)
             TextTop += TextFont.GetHeight(g)
-        End If
-        If pProject.PrintDetails Then
-            g.DrawString(Details, TextFont, Brushes.Black, New RectangleF(Left, TextTop, Width, TextFont.GetHeight(g) * 2), Centred)
+            If pProject.PrintDetails Then g.DrawString(Details, TextFont, Brushes.Black, Left + Width / 2, TextTop, Centred)
         End If
     End Sub
 

@@ -79,6 +79,9 @@ Public Class GalleryProject
     PrintFontName = Copy.PrintFontName
     ' Image size
     ImageSize = Copy.ImageSize
+    ' Output format and slideshow link
+    OutputFormat = Copy.OutputFormat
+    Slideshow = Copy.Slideshow
     ' After we've defined everything, reset the IsModified property back to False.
     IsModified = False
   End Sub
@@ -145,6 +148,8 @@ Public Class GalleryProject
           If PrintPreview <> .PrintPreview Then Exit Function
           If PrintFontName <> .PrintFontName Then Exit Function
           If ImageSize <> .ImageSize Then Exit Function
+          If OutputFormat <> .OutputFormat Then Exit Function
+          If Slideshow <> .Slideshow Then Exit Function
         End With
         TestEqual = True
       End If

@@ -193,7 +193,7 @@ namespace JALVETOR.Indolence
             WriteLine("<head>");
             WriteLine("<meta name=\"robots\" content=\"noindex\">");
             WriteLine("<meta http-equiv=\"Content-Language\" content=\"en-us\">");
-            WriteLine("<meta http-equiv=\"Content-Type\" content=\"text/html; charset=ISO-8859-1\">");
+            WriteLine("<meta http-equiv=\"Content-Type\" content=\"text/html; charset=UTF-8\">");
 
             if( stylesheet != null )
                 WriteLine("<link rel=\"stylesheet\" type=\"text/css\" href=\"{0}\">", stylesheet);

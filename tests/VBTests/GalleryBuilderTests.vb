@@ -38,7 +38,7 @@ Public Class GalleryBuilderTests
         Dim List As ListView.ListViewItemCollection = Pictures(Folder)
         Dim p As New GalleryProject
         p.Name = "Trip"
-        p.Description = "Two days away"
+        p.Description = "Two days away, caf" & ChrW(233) & " to caf" & ChrW(233)
         p.ImageSize = 400
         p.HideExtensions = False
         p.NavButtons = False
@@ -56,7 +56,8 @@ Public Class GalleryBuilderTests
         Dim Index As String = File.ReadAllText(b.HtmlIndexFilename)
         Assert.Contains("<title>Trip</title>", Index)
         Assert.Contains("href=""site.css""", Index)
-        Assert.Contains("Two days away", Index)
+        Assert.Contains("charset=UTF-8", Index)
+        Assert.Contains("Two days away, caf" & ChrW(233) & " to caf" & ChrW(233), Index)
         Assert.Contains("<a href=""bigbeach.html"">", Index)
         Assert.Contains("<img src=""thumbs/bigbeach.jpg"" width=""100"" height=""50"">", Index)
         Assert.Contains("<a href=""slideshow.html"">", Index)
@@ -82,6 +83,9 @@ Public Class GalleryBuilderTests
         Assert.Contains("<a href=""bigbeach/"">", Index)
         Beach = File.ReadAllText(Path.Combine(Out, "bigbeach", "index.html"))
         Assert.Contains("<img src=""../bigbeach.jpg""", Beach)
+        Assert.Contains("href=""../site.css""", Beach)
+        Assert.Contains("<a href=""http://home.test/"">Home</a>", Beach)
+        Assert.Contains("href=""../site.css""", File.ReadAllText(Path.Combine(Out, "slideshow", "index.html")))
         Assert.Contains("<a href=""../hill/""><img src=""../next.gif""", Beach)
         Assert.Contains("<a href=""../""><img src=""../index.gif""", Beach)
         Assert.True(File.Exists(Path.Combine(Out, "next.gif")))
@@ -128,7 +132,7 @@ Public Class GalleryBuilderTests
     Public Sub WebGalleryButtonPublishesByFtpAndPrintButtonPreviews()
         FirstStart()
         Dim g As Gallery = StartGalleria()
-        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red, "a.gif", Color.Green)
+        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red, "a.gif", Color.Green, "c.bmp", Color.Blue)
         g.cmnuSourceCopyAll.PerformClick()
         Dim p As GalleryProject = Project(g)
         p.Pathname = "trip" & Guid.NewGuid().ToString("N")
@@ -144,7 +148,8 @@ Public Class GalleryBuilderTests
         Dim Remote As String = Path.Combine(Environment.GetEnvironmentVariable("FTP_TEST_ROOT"), p.Pathname)
         Assert.True(File.Exists(Path.Combine(Remote, "index.html")))
         Assert.True(File.Exists(Path.Combine(Remote, "b.jpg")))
-        Assert.True(File.Exists(Path.Combine(Remote, "thumbs", "a.gif")))
+        Assert.StartsWith("GIF8", File.ReadAllText(Path.Combine(Remote, "thumbs", "a.gif")))
+        Assert.StartsWith("BM", File.ReadAllText(Path.Combine(Remote, "c.bmp")))
         Assert.True(File.Exists(Path.Combine(Remote, "a", "index.html")))
         Assert.False(Directory.Exists(Path.Combine(Application.StartupPath, "Temp", p.Pathname)))
 
@@ -157,6 +162,36 @@ Public Class GalleryBuilderTests
         AnswerMessageBox("No")
         g.buttonPrint.PerformClick()
         Assert.Equal(p.Name, Previewed)
+        g.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PrintButtonPutsTitleDescriptionAndCaptionsOnPaper()
+        FirstStart()
+        Dim g As Gallery = StartGalleria()
+        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red)
+        g.cmnuSourceCopyAll.PerformClick()
+        CType(g.lvSelected.Items(0).Tag, GalleryPictureInfo).Comment = "Waves all day"
+        Dim p As GalleryProject = Project(g)
+        p.Description = "Two days away"
+        p.PrintPreview = False
+        p.PrintDetails = True
+        Dim Print As Action = Sub()
+                                  Answer(Of WizardDialog)(Sub(w) Click(w, "buttonNext"))
+                                  AnswerMessageBox("No")
+                                  g.buttonPrint.PerformClick()
+                              End Sub
+        Dim Paper As String = PrintedText(Print)
+        Assert.Contains(p.Name, Paper)
+        Assert.Contains("Two days away", Paper)
+        Assert.Contains("Waves all day", Paper)
+        Assert.Contains("120 x 90 pixels", Paper)
+
+        ' The details belong to the captions: with captions off they are not printed either.
+        p.PrintCaptions = False
+        Paper = PrintedText(Print)
+        Assert.DoesNotContain("Waves all day", Paper)
+        Assert.DoesNotContain("pixels", Paper)
         g.Close()
     End Sub
 

@@ -182,6 +182,29 @@ Public Class ProjectAndMenuTests
     End Sub
 
     <Fact>
+    Public Sub CancelledWizardKeepsOutputFormatAndSlideshow()
+        FirstStart()
+        Dim g As Gallery = StartGalleria()
+        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red)
+        g.cmnuSourceCopyAll.PerformClick()
+        Project(g).OutputFormat = 1
+        Project(g).Slideshow = False
+        Answer(Of WizardDialog)(Sub(w) Click(w, "buttonCancel"))
+        g.buttonPrint.PerformClick()
+        Assert.Equal(1, Project(g).OutputFormat)
+        Assert.False(Project(g).Slideshow)
+
+        ' Either setting changed alone is a change to save.
+        Dim Changed As New GalleryProject(Project(g))
+        Changed.OutputFormat = 0
+        Assert.False(Changed.Equals(Project(g)))
+        Changed = New GalleryProject(Project(g))
+        Changed.Slideshow = True
+        Assert.False(Changed.Equals(Project(g)))
+        g.Close()
+    End Sub
+
+    <Fact>
     Public Sub HelpMenuRegistersAndShowsTheTrial()
         FirstStart()
         Dim g As Gallery = StartGalleria()
@@ -200,7 +223,10 @@ Public Class ProjectAndMenuTests
         CType(License(g).Features("TrialPeriod"), JALVETOR.Dispensation.FeatureSubscription).ActivationDateTime = Date.Now.AddDays(-31)
         Assert.StartsWith("The trial period for this software has expired.", AboutText(g))
 
+        ' Help > Contents opens the help file that ships beside the program.
+        Assert.True(File.Exists(Path.Combine(Application.StartupPath, g.helpMain.HelpNamespace)))
         g.mnuHelpContents.PerformClick()
+        Assert.Equal(Cursors.Default, g.Cursor)
         g.Close()
     End Sub
 

@@ -197,6 +197,36 @@ Public Module Helpers
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Runs Print and returns the text of the PDF that the default printer, CUPS's cups-pdf, then
+    ''' writes into the PDF folder of the user's home, as pdftotext reads it.
+    ''' </summary>
+    Public Function PrintedText(ByVal Print As Action) As String
+        Dim Folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim Before As New ArrayList
+        If Directory.Exists(Folder) Then Before.AddRange(Directory.GetFiles(Folder, "*.pdf"))
+        Print()
+        Dim Until As Date = Date.Now.AddSeconds(60)
+        Do While Date.Now < Until
+            Pump(500)
+            If Directory.Exists(Folder) Then
+                For Each Pdf As String In Directory.GetFiles(Folder, "*.pdf")
+                    If Not Before.Contains(Pdf) Then
+                        Dim Info As New Diagnostics.ProcessStartInfo("pdftotext", """" & Pdf & """ -")
+                        Info.UseShellExecute = False
+                        Info.RedirectStandardOutput = True
+                        Using Reader As Diagnostics.Process = Diagnostics.Process.Start(Info)
+                            Dim Text As String = Reader.StandardOutput.ReadToEnd()
+                            Reader.WaitForExit()
+                            If Reader.ExitCode = 0 Then Return Text
+                        End Using
+                    End If
+                Next
+            End If
+        Loop
+        Throw New TimeoutException("The printer wrote no PDF.")
+    End Function
+
     Public Function Names(ByVal LV As ListView) As String()
         Dim Result(LV.Items.Count - 1) As String
         For i As Integer = 0 To LV.Items.Count - 1
