@@ -336,7 +336,6 @@ Public Class GalleryBuilder
     End Sub
 
     Private Sub Doc_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-        Dim Pics() As GalleryPictureInfo = pPrintPictures
         Dim Area As Rectangle = e.MarginBounds
         Dim TextFont As New Font(pProject.PrintFontName, 10)
         Dim Centred As New StringFormat
@@ -360,12 +359,12 @@ Public Class GalleryBuilder
         Dim Rows As Integer = Math.Max(1, CInt(Math.Floor((Area.Bottom - Top) / CellHeight)))
         For Row As Integer = 0 To Rows - 1
             For Col As Integer = 0 To Cols - 1
-                If pNextPicture >= Pics.Length Then Exit For
-                PrintPicture(e.Graphics, Pics(pNextPicture), Area.Left + Col * CellWidth, Top + Row * CellHeight, CellWidth, TextFont, Centred)
+                If pNextPicture >= pPrintPictures.Length Then Exit For
+                PrintPicture(e.Graphics, pPrintPictures(pNextPicture), Area.Left + Col * CellWidth, Top + Row * CellHeight, CellWidth, TextFont, Centred)
                 pNextPicture += 1
             Next
         Next
-        e.HasMorePages = (pNextPicture < Pics.Length)
+        e.HasMorePages = (pNextPicture < pPrintPictures.Length)
     End Sub
 
     ' A picture fitted into a square cell, with its caption below it and the details under that. The
