@@ -130,10 +130,7 @@ Public Class GalleryBuilderTests
 
     <Fact>
     Public Sub WebGalleryButtonPublishesByFtpAndPrintButtonPreviews()
-        FirstStart()
-        Dim g As Gallery = StartGalleria()
-        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red, "a.gif", Color.Green, "c.bmp", Color.Blue)
-        g.cmnuSourceCopyAll.PerformClick()
+        Dim g As Gallery = StartWithGallery("b.jpg", Color.Red, "a.gif", Color.Green, "c.bmp", Color.Blue)
         Dim p As GalleryProject = Project(g)
         p.Pathname = "trip" & Guid.NewGuid().ToString("N")
         p.SendToDisk = False
@@ -167,10 +164,7 @@ Public Class GalleryBuilderTests
 
     <Fact>
     Public Sub PrintButtonPutsTitleDescriptionAndCaptionsOnPaper()
-        FirstStart()
-        Dim g As Gallery = StartGalleria()
-        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red)
-        g.cmnuSourceCopyAll.PerformClick()
+        Dim g As Gallery = StartWithGallery("b.jpg", Color.Red)
         CType(g.lvSelected.Items(0).Tag, GalleryPictureInfo).Comment = "Waves all day"
         Dim p As GalleryProject = Project(g)
         p.Description = "Two days away"
@@ -197,10 +191,7 @@ Public Class GalleryBuilderTests
 
     <Fact>
     Public Sub ExpiredTrialWritesTheGalleryButKeepsFtpOff()
-        FirstStart()
-        Dim g As Gallery = StartGalleria()
-        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red)
-        g.cmnuSourceCopyAll.PerformClick()
+        Dim g As Gallery = StartWithGallery("b.jpg", Color.Red)
         CType(License(g).Features("TrialPeriod"), JALVETOR.Dispensation.FeatureSubscription).ActivationDateTime = Date.Now.AddDays(-31)
         Dim p As GalleryProject = Project(g)
         p.Pathname = "late" & Guid.NewGuid().ToString("N")

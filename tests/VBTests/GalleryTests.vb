@@ -183,10 +183,7 @@ Public Class ProjectAndMenuTests
 
     <Fact>
     Public Sub CancelledWizardKeepsOutputFormatAndSlideshow()
-        FirstStart()
-        Dim g As Gallery = StartGalleria()
-        g.fileSource.Filename = PictureFolder("b.jpg", Color.Red)
-        g.cmnuSourceCopyAll.PerformClick()
+        Dim g As Gallery = StartWithGallery("b.jpg", Color.Red)
         Project(g).OutputFormat = 1
         Project(g).Slideshow = False
         Answer(Of WizardDialog)(Sub(w) Click(w, "buttonCancel"))

@@ -172,6 +172,18 @@ Public Module Helpers
     End Function
 
     ''' <summary>
+    ''' Galleria at a first start, with a folder of the pictures given (as for PictureFolder) copied
+    ''' into its gallery.
+    ''' </summary>
+    Public Function StartWithGallery(ByVal ParamArray Pictures() As Object) As Gallery
+        FirstStart()
+        Dim g As Gallery = StartGalleria()
+        g.fileSource.Filename = PictureFolder(Pictures)
+        g.cmnuSourceCopyAll.PerformClick()
+        Return g
+    End Function
+
+    ''' <summary>
     ''' A folder of pictures, each a plain colour: names ending .jpg, .gif, .bmp or .png.
     ''' </summary>
     Public Function PictureFolder(ByVal ParamArray Pictures() As Object) As String
