@@ -178,7 +178,7 @@ Public Class Gallery
     End Function
     ''' <summary>
     ''' Writes each list thumbnail into a cache folder under the startup path. An existing cache
-    ''' file is never overwritten.
+    ''' file is never overwritten, so the picture's rotation is part of its name.
     ''' </summary>
     Private Sub SaveThumbnails(ByVal Pathname As String, ByRef LV As ListView)
         Dim CachePath As String = System.IO.Path.Combine(Application.StartupPath, Pathname)
@@ -192,10 +192,10 @@ Public Class Gallery
             LI = LV.Items(i)
             GPI = CType(LI.Tag, GalleryPictureInfo)
             im = LV.LargeImageList.Images(LI.ImageIndex)
-            ' Key is the name without extension plus the full path's hash. Example:
-            ' C:\Pics\beach.jpg becomes "beach-<hash>.bmp", so same-named files in other folders
-            ' get separate entries. Rotation is not part of the key.
-            ThumbFile = System.IO.Path.Combine(CachePath, System.IO.Path.GetFileNameWithoutExtension(GPI.Filename)) + "-" + GPI.Filename.GetHashCode.ToString + ".bmp"
+            ' Key is the name without extension plus the full path's hash and the rotation. Example:
+            ' C:\Pics\beach.jpg unrotated becomes "beach-<hash>-0.bmp", so same-named files in other
+            ' folders get separate entries.
+            ThumbFile = System.IO.Path.Combine(CachePath, System.IO.Path.GetFileNameWithoutExtension(GPI.Filename)) + "-" + GPI.Filename.GetHashCode.ToString + "-" + GPI.Rotation.ToString + ".bmp"
             If Not (IO.File.Exists(ThumbFile)) Then im.Save(ThumbFile, Imaging.ImageFormat.Bmp)
         Next
     End Sub
@@ -203,11 +203,11 @@ Public Class Gallery
     ''' Must build the same file name as SaveThumbnails. Returns Nothing when there is no cache
     ''' folder or no file.
     ''' </summary>
-    Private Function FindThumbnail(ByVal Pathname As String, ByVal Target As String) As Bitmap
+    Private Function FindThumbnail(ByVal Pathname As String, ByVal Target As String, Optional ByVal Rotation As Integer = 0) As Bitmap
         Dim result As Bitmap = Nothing
         Dim CachePath As String = System.IO.Path.Combine(Application.StartupPath, Pathname)
         If IO.Directory.Exists(CachePath) Then
-            Dim ThumbFile As String = System.IO.Path.Combine(CachePath, System.IO.Path.GetFileNameWithoutExtension(Target)) + "-" + Target.GetHashCode().ToString + ".bmp"
+            Dim ThumbFile As String = System.IO.Path.Combine(CachePath, System.IO.Path.GetFileNameWithoutExtension(Target)) + "-" + Target.GetHashCode().ToString + "-" + Rotation.ToString + ".bmp"
             Dim im As Image
             If IO.File.Exists(ThumbFile) Then
                 im = Image.FromFile(ThumbFile)
@@ -222,9 +222,9 @@ Public Class Gallery
     ''' Deletes both thumbnail caches and regenerates every thumbnail from the picture files.
     ''' </summary>
     Private Sub ClearThumbnailCache()
+        Dim Busy As New ProgressDialog("Clearing stored thumbnails", 2, False)
         Try
             Application.DoEvents()
-            Dim Busy As New ProgressDialog("Clearing stored thumbnails", 2, False)
             Busy.Show(Me, True)
             If IO.Directory.Exists(System.IO.Path.Combine(Application.StartupPath, "SourceCache")) Then
                 IO.Directory.Delete(System.IO.Path.Combine(Application.StartupPath, "SourceCache"), True)
@@ -235,12 +235,14 @@ Public Class Gallery
             End If
             Busy.Close()
         Catch e As IO.IOException
+            Busy.Close()
             MessageBox.Show(e.Message)
             ' On an IO error the lists are left as they were and are not rebuilt.
             Return
         End Try
-        ' Rebuild the lists
+        ' Rebuild the lists from the folder and gallery shown now
         SuppressFileChangeHandler = True
+        UpdateProjectPictures()
         PopulateSourceList(Project.SourcePath)
         PopulateSelectedFromProject()
         SuppressFileChangeHandler = False
@@ -277,10 +279,12 @@ Public Class Gallery
         lvSource.View = View.LargeIcon
         lvSource.LargeImageList = imagesSourceLarge
         Dim FileList As New ArrayList
-        ' Only .jpg, .gif and .bmp files are listed.
-        FileList.AddRange(Dir.GetFiles("*.jpg"))
-        FileList.AddRange(Dir.GetFiles("*.gif"))
-        FileList.AddRange(Dir.GetFiles("*.bmp"))
+        ' Only .jpg, .gif and .bmp files are listed. A folder that is gone lists none.
+        If Dir.Exists Then
+            FileList.AddRange(Dir.GetFiles("*.jpg"))
+            FileList.AddRange(Dir.GetFiles("*.gif"))
+            FileList.AddRange(Dir.GetFiles("*.bmp"))
+        End If
         Dim FileCount As Integer = FileList.Count
         Dim Progress As New ProgressDialog("Generating Source Thumbnails", FileCount, False)
         Progress.Show(Me, False)
@@ -369,13 +373,16 @@ Public Class Gallery
         SortSourceList()
     End Sub
     ''' <summary>
-    ''' Rebuilds the gallery list from Project.Pictures. It does nothing when there is no project or
-    ''' no pictures.
+    ''' Rebuilds the gallery list from Project.Pictures. It does nothing when there is no project,
+    ''' and only empties the list when there are no pictures.
     ''' </summary>
     Private Sub PopulateSelectedFromProject()
         If (Project Is Nothing) Then Return
-        If (Project.Pictures Is Nothing) Then Return
-        If (Project.Pictures.Length = 0) Then Return
+        If (Project.Pictures Is Nothing) OrElse (Project.Pictures.Length = 0) Then
+            lvSelected.Items.Clear()
+            imagesSelectedLarge.Images.Clear()
+            Return
+        End If
         lvSelected.BeginUpdate()
         Busy()
         Dim Progress As New ProgressDialog("Generating Selected Thumbnails", Project.Pictures.Length, False)
@@ -386,7 +393,7 @@ Public Class Gallery
         Dim bm As Bitmap
         For Each GPI As GalleryPictureInfo In Project.Pictures
             Application.DoEvents()
-            bm = FindThumbnail("SelectedCache", GPI.Filename)
+            bm = FindThumbnail("SelectedCache", GPI.Filename, GPI.Rotation)
             If (bm Is Nothing) Then bm = CreateThumbnailImage(GPI.Filename, NXBM, GPI.Rotation)
             imagesSelectedLarge.Images.Add(bm)
             ' Gallery items show the target name, not the source file name.
@@ -490,12 +497,13 @@ Public Class Gallery
         ViewSelectedPicture(lvSelected)
     End Sub
     Private Sub textFileComment_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles textFileComment.TextChanged
-        ' The comment is stored in the picture on every keystroke.
+        ' The comment is stored in the picture on every keystroke. Showing a picture's own comment
+        ' is no change.
         If (lvSelected.SelectedItems.Count = 0) Then Return
         Dim LI As ListViewItem = lvSelected.SelectedItems(0)
         Dim GPI As GalleryPictureInfo = CType(LI.Tag, GalleryPictureInfo)
+        If (GPI.Comment <> textFileComment.Text) Then Project.IsModified = True
         GPI.Comment = textFileComment.Text
-        Project.IsModified = True
     End Sub
     Private Sub cmnuPictureRename_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmnuPictureRename.Click
         If lvSelected.SelectedItems.Count > 0 Then
@@ -860,6 +868,9 @@ Public Class Gallery
 
     Private Sub mnuFileNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileNew.Click
         Application.DoEvents()
+        ' Make a backup copy of the Project, with its gallery, in case the user cancels out
+        UpdateProjectPictures()
+        Dim ProjectClone As New GalleryProject(Project)
         ' The current project is reset in place, and the gallery list is cleared before the wizard
         ' opens.
         Project.Name = "New Project"
@@ -869,11 +880,9 @@ Public Class Gallery
         Project.SourcePath = fileSource.Filename
         SaveFileDlg.FileName = Project.Filename
         RemoveAllSelected()
-        ' The emptied gallery goes into the project before it is copied and compared below.
+        ' The emptied gallery goes into the project before it is compared below.
         UpdateProjectPictures()
         SetCaption()
-        ' Make a backup copy of the Project in case the user cancels out
-        Dim ProjectClone As New GalleryProject(Project)
 
         Dim NewPage As New WizPageNew
         NewPage.Tag = Project
@@ -886,6 +895,8 @@ Public Class Gallery
         WizardDlg.Pages.Add(New WizardPage(NewPage, "New Project Settings", NewPage.helpPage))
         If WizardDlg.ShowDialog(Me) = DialogResult.Cancel Then
             Project = New GalleryProject(ProjectClone)
+            PopulateSelectedFromProject()
+            SetCaption()
             Busy(False)
             Return
         End If

@@ -95,9 +95,9 @@ Public Class GalleryProject
       Dim PicIndex As Integer
       Dim CompareWith As GalleryProject = CType(CompareObj, GalleryProject)
       ' First, make sure we have the same number of pictures.
-      If Pictures.Length = CompareWith.Pictures.Length Then
+      If PictureCount(Pictures) = PictureCount(CompareWith.Pictures) Then
         ' Then check the contents of the pictures
-        For PicIndex = 0 To Pictures.Length - 1
+        For PicIndex = 0 To PictureCount(Pictures) - 1
           ' Pictures are compared by position, so the same pictures in a different order count as
           ' a change. Modified is not compared.
           If Pictures(PicIndex).Filename <> CompareWith.Pictures(PicIndex).Filename Then Exit Function
@@ -109,6 +109,7 @@ Public Class GalleryProject
         With CompareWith
           ' VB string <> treats Nothing and "" as equal, so an unset text and an empty one are the
           ' same here. Only the settings listed in this block count toward equality.
+          If SourcePath <> .SourcePath Then Exit Function
           If Name <> .Name Then Exit Function
           If Pathname <> .Pathname Then Exit Function
           If Description <> .Description Then Exit Function
@@ -155,6 +156,12 @@ Public Class GalleryProject
       End If
     End If
     Return TestEqual
+  End Function
+
+  ' A project that has no picture list yet counts as one with no pictures.
+  Private Shared Function PictureCount(ByVal List() As GalleryPictureInfo) As Integer
+    If List Is Nothing Then Return 0
+    Return List.Length
   End Function
 
   '******************************************************************************

@@ -29,7 +29,7 @@ Public Class ViewPicture
       img.Dispose()
       If Marshal.IsComObject(img) Then Marshal.ReleaseComObject(img)
     Else
-      ' GDI+ keeps the file open while this Bitmap is in use.
+      ' GDI+ keeps the file open while this Bitmap is in use, until ShowDialog ends.
       pic = New Bitmap(Filename)
     End If
     pForm.pictureBox.Image = pic
@@ -38,9 +38,12 @@ Public Class ViewPicture
     pForm.ClientSize = New Size(pForm.pictureBox.Width, pForm.pictureBox.Height)
   End Sub
 
-  ' Give control programmatically
+  ' Give control programmatically. Once closed, the picture and the window are released, so the
+  ' file is no longer held open.
   Public Sub ShowDialog(ByRef Parent As System.Windows.Forms.IWin32Window)
     pForm.ShowDialog(Parent)
+    pForm.pictureBox.Image.Dispose()
+    pForm.Dispose()
   End Sub
 
   ' Setting the picture form icon

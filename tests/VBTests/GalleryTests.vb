@@ -46,9 +46,9 @@ End Class
 
 Public Class SourceAndGalleryTests
 
-    Private Function Pixel(ByVal Images As ImageList, ByVal Item As ListViewItem) As Color
+    Private Function Pixel(ByVal Images As ImageList, ByVal Item As ListViewItem, Optional ByVal X As Integer = 40, Optional ByVal Y As Integer = 30) As Color
         Using bm As New Bitmap(Images.Images(Item.ImageIndex))
-            Return bm.GetPixel(40, 30)
+            Return bm.GetPixel(X, Y)
         End Using
     End Function
 
@@ -77,10 +77,15 @@ Public Class SourceAndGalleryTests
         Dim b As ListViewItem = g.lvSource.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "b.jpg")
         Assert.True(Pixel(g.imagesSourceLarge, b).R > 200)
 
+        ' Clearing keeps the gallery and the folder as they are now, with fresh thumbnails.
+        g.cmnuSourceCopyAll.PerformClick()
+        g.fileSource.Filename = PictureFolder("e.jpg", Color.Green)
         g.mnuFileClear.PerformClick()
         Assert.False(Directory.Exists(Path.Combine(Application.StartupPath, "SourceCache")))
-        b = g.lvSource.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "b.jpg")
-        Assert.True(Pixel(g.imagesSourceLarge, b).B > 200)
+        Assert.Equal(New String() {"e.jpg"}, Names(g.lvSource))
+        Assert.Equal(3, g.lvSelected.Items.Count)
+        b = g.lvSelected.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "b.jpg")
+        Assert.True(Pixel(g.imagesSelectedLarge, b).B > 200)
         g.Close()
         Assert.True(Directory.Exists(Path.Combine(Application.StartupPath, "SourceCache")))
     End Sub
@@ -99,6 +104,9 @@ Public Class SourceAndGalleryTests
         g.lvSource.Items(2).Selected = True
         Raise(g.lvSource, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal(New String() {"a.gif", "a.gif", "b.jpg", "c.bmp", "c.bmp"}, Names(g.lvSelected))
+        ' The next start shows the gallery from the thumbnails stored at closing.
+        g.Close()
+        g = StartGalleria()
 
         g.lvSelected.Items(2).Selected = True
         Raise(g.lvSelected, "OnAfterLabelEdit", New LabelEditEventArgs(2, "Beach.gif"))
@@ -120,6 +128,12 @@ Public Class SourceAndGalleryTests
         g.cmnuPictureRotateLeft.PerformClick()
         g.cmnuPictureRotateLeft.PerformClick()
         Assert.Equal(-1, Beach.Rotation)
+        ' The rotated thumbnail, on its side with the grey margin at the right, is the one stored.
+        g.Close()
+        g = StartGalleria()
+        g.lvSelected.Items(2).Selected = True
+        Assert.True(Pixel(g.imagesSelectedLarge, g.lvSelected.Items(2), 70, 10).G > 100)
+        Assert.True(Pixel(g.imagesSelectedLarge, g.lvSelected.Items(2), 10, 70).R > 200)
 
         Dim Viewed As Size
         Answer(Of ViewPictureForm)(Sub(v)
@@ -155,6 +169,9 @@ Public Class ProjectAndMenuTests
         Assert.Equal("Summer Trip", Project(g).Name)
         Assert.Equal("Two pictures", Project(g).Description)
         Assert.EndsWith(" - Summer Trip", g.Text)
+        Dim Empty As String = Path.Combine(TempFolder(), "empty.galleria")
+        AnswerFileDialog(CType(Field(g, "SaveFileDlg"), FileDialog), Empty)
+        g.mnuFileSaveAs.PerformClick()
 
         g.cmnuSourceCopyAll.PerformClick()
         g.lvSelected.Items(0).Selected = True
@@ -178,11 +195,22 @@ Public Class ProjectAndMenuTests
         Assert.Equal("First", CType(g.lvSelected.Items(0).Tag, GalleryPictureInfo).Comment)
         Assert.Equal("s3cret", Project(g).FtpPassword)
         Assert.EndsWith(" - Summer Trip", g.Text)
+
+        ' A source folder that is gone lists no pictures.
+        Directory.Delete(Folder, True)
+        AnswerFileDialog(CType(Field(g, "OpenFileDlg"), FileDialog), Saved)
+        g.mnuFileOpen.PerformClick()
+        Assert.Empty(g.lvSource.Items)
+        Assert.Equal(Gallery, Names(g.lvSelected))
+        ' A project with an empty gallery shows none of the pictures shown before.
+        AnswerFileDialog(CType(Field(g, "OpenFileDlg"), FileDialog), Empty)
+        g.mnuFileOpen.PerformClick()
+        Assert.Empty(g.lvSelected.Items)
         g.Close()
     End Sub
 
     <Fact>
-    Public Sub CancelledWizardKeepsOutputFormatAndSlideshow()
+    Public Sub CancelledWizardsKeepTheProjectAndItsGallery()
         Dim g As Gallery = StartWithGallery("b.jpg", Color.Red)
         Project(g).OutputFormat = 1
         Project(g).Slideshow = False
@@ -198,6 +226,18 @@ Public Class ProjectAndMenuTests
         Changed = New GalleryProject(Project(g))
         Changed.Slideshow = True
         Assert.False(Changed.Equals(Project(g)))
+        Changed = New GalleryProject(Project(g))
+        Changed.SourcePath = TempFolder()
+        Assert.False(Changed.Equals(Project(g)))
+        ' New projects have no pictures yet, and are alike.
+        Assert.True(New GalleryProject().Equals(New GalleryProject()))
+
+        ' Cancelling a new project gives back the one before it, with its gallery.
+        Answer(Of WizardDialog)(Sub(w) Click(w, "buttonCancel"))
+        g.mnuFileNew.PerformClick()
+        Assert.Equal("My Pictures", Project(g).Name)
+        Assert.EndsWith(" - My Pictures", g.Text)
+        Assert.Equal(New String() {"b.jpg"}, Names(g.lvSelected))
         g.Close()
     End Sub
 
