@@ -253,12 +253,18 @@ namespace IxvaNo
 			if(RegistryKey == null)
 				return;
 
-			// The key lives under HKEY_LOCAL_MACHINE, so opening it for writing or creating it can
-			// fail for a user without rights to that hive.
-			RegistryKey rk = Registry.LocalMachine.OpenSubKey(
-				RegistryKey, true);
-			if (null == rk)
-				rk = Registry.LocalMachine.CreateSubKey(RegistryKey);
+			// The key lives under HKEY_LOCAL_MACHINE, so opening it for writing or creating it
+			// throws for a user without rights to that hive; the history is then not saved.
+			RegistryKey rk = null;
+			try
+			{
+				rk = Registry.LocalMachine.OpenSubKey(
+					RegistryKey, true);
+				if (null == rk)
+					rk = Registry.LocalMachine.CreateSubKey(RegistryKey);
+			}
+			catch (System.Security.SecurityException) { }
+			catch (UnauthorizedAccessException) { }
 			if (null == rk)
 				return;
 			rk.SetValue("NumPaths", pHistory.Count);
@@ -286,7 +292,10 @@ namespace IxvaNo
 			// A missing NumPaths value is read as 0, so an empty key leaves the history empty.
 			int count = (int)rk.GetValue("NumPaths", 0);
 			if (0 >= count)
+			{
+				rk.Close();
 				return;
+			}
 			// Get history items from registry
 			for(int i = 0; i < count; i++)
 			{
@@ -447,6 +456,7 @@ namespace IxvaNo
 				// -20 is fudge factor for box type
 
 			g.Dispose();
+			sf.Dispose();
 
 			// Based on the chars fitted, return substring
 			// (might be whole thing)
