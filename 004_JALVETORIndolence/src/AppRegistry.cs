@@ -72,6 +72,9 @@ namespace JALVETOR.Indolence
         foreach (String valuename in valuenames)
           pKeys[valuename] = rootkey.GetValue(valuename, null);
       }
+
+      // Each key, the root and every subkey opened above, is closed once it is read.
+      rootkey.Close();
     }
 
     public override void Read()
@@ -87,7 +90,10 @@ namespace JALVETOR.Indolence
         RegistryKey reg = GetRegKey((String) keypair.Key);
         
         if (reg != null)
+        {
           reg.SetValue((String) keypair.Key, keypair.Value);
+          reg.Close();
+        }
       }
     }
 
@@ -97,6 +103,7 @@ namespace JALVETOR.Indolence
       
       // Throws if the value or its key is absent, and in that case the in-memory entry is kept.
       reg.DeleteValue(key);
+      reg.Close();
       base.Delete(key);
     }
 

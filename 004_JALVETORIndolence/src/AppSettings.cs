@@ -103,9 +103,8 @@ namespace JALVETOR.Indolence
             {
                 XmlSerializer xmlWriter = new XmlSerializer(obj.GetType());
 
-                TextWriter tw = new StreamWriter(filename);
-                xmlWriter.Serialize(tw, obj);
-                tw.Close();
+                using (TextWriter tw = new StreamWriter(filename))
+                    xmlWriter.Serialize(tw, obj);
             }
             catch (System.InvalidOperationException e)
             {

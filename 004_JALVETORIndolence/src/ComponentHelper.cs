@@ -433,11 +433,14 @@ namespace JALVETOR.Indolence
         }
 
         /// <summary>
-        /// Reached from both MenuItem.Click and CheckBox.CheckedChanged. Dependents are updated
-        /// first, then the property is written, then focus moves.
+        /// Reached from both MenuItem.Click and CheckBox.CheckedChanged. A clicked MenuItem does not
+        /// check itself, so it is turned over first. Dependents are updated next, then the property
+        /// is written, then focus moves.
         /// </summary>
         private void HandleCheckedChanged( object sender, EventArgs e )
         {
+            if( IsMenu )
+                Checked = !Checked;
             UpdateCheckedState();
             WriteProperty();
 

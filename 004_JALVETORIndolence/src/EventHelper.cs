@@ -78,8 +78,12 @@ namespace JALVETOR.Indolence
         MethodInfo handlerMethod = GetHandlerMethod(methodName, parms);
         if (handlerMethod != null)
         {
-          // CreateDelegate is given no target, so the handler method must be static or it throws.
-          Delegate handler = Delegate.CreateDelegate(evType, handlerMethod);
+          // An instance method is bound to the handler object; a static one needs no target.
+          Delegate handler;
+          if (handlerMethod.IsStatic)
+            handler = Delegate.CreateDelegate(evType, handlerMethod);
+          else
+            handler = Delegate.CreateDelegate(evType, HandlerObject, handlerMethod);
           pHandlers.Add(ev, handler);
         }
       }

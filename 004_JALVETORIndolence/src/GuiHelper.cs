@@ -33,7 +33,7 @@ namespace JALVETOR.Indolence
 
     /// <summary>
     /// Draws an 8-pixel line, the caption, and then an etched line to the right edge, all centred
-    /// vertically. The pens and brushes are never disposed.
+    /// vertically, with the system's own pens and brush.
     /// </summary>
     public static void DrawBevelLineCaption(Graphics g, string caption, Control control)
     {
@@ -44,13 +44,13 @@ namespace JALVETOR.Indolence
       int mp=control.Height/2;
       SizeF sz=g.MeasureString(caption, control.Font);
       
-      g.DrawLine(new Pen(Color.FromKnownColor(KnownColor.ControlDark)), py, mp, py+px, mp);
-      g.DrawLine(new Pen(Color.FromKnownColor(KnownColor.ControlLightLight)), py, mp+1, py+px, mp+1);
-      g.DrawString(caption, control.Font, new SolidBrush(Color.FromKnownColor(KnownColor.ControlText)), py+px+2, (my-control.Font.Height)/2);
+      g.DrawLine(SystemPens.ControlDark, py, mp, py+px, mp);
+      g.DrawLine(SystemPens.ControlLightLight, py, mp+1, py+px, mp+1);
+      g.DrawString(caption, control.Font, SystemBrushes.ControlText, py+px+2, (my-control.Font.Height)/2);
       // The right line starts 4 pixels past the 8-pixel lead, leaving room for the caption offset
       // of 2.
-      g.DrawLine(new Pen(Color.FromKnownColor(KnownColor.ControlDark)), py+px+4+sz.Width, mp, mx, mp);
-      g.DrawLine(new Pen(Color.FromKnownColor(KnownColor.ControlLightLight)), py+px+4+sz.Width, mp+1, mx, mp+1);
+      g.DrawLine(SystemPens.ControlDark, py+px+4+sz.Width, mp, mx, mp);
+      g.DrawLine(SystemPens.ControlLightLight, py+px+4+sz.Width, mp+1, mx, mp+1);
     }
 
     public ComponentHelper Add(Component component)

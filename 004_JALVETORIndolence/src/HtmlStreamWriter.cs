@@ -4,8 +4,7 @@ using System.IO;
 namespace JALVETOR.Indolence
 {
 	/// <summary>
-	/// &lt;html&gt; is written on construction and &lt;/html&gt; only by Close. Disposing through a
-	/// using block does not pass through this override.
+	/// &lt;html&gt; is written on construction and &lt;/html&gt; when the writer is closed or disposed.
 	/// </summary>
 	public class HtmlStreamWriter : StreamWriter
 	{
@@ -21,10 +20,12 @@ namespace JALVETOR.Indolence
             WriteLine("<html>"); 
         }
        
-        public override void Close()
+        protected override void Dispose(bool disposing)
         {
-            WriteLine("</html>");
-            base.Close();
+            // Close comes here too; a second call finds the stream already gone.
+            if (disposing && BaseStream != null)
+                WriteLine("</html>");
+            base.Dispose(disposing);
         }
 
         public string DefaultClass

@@ -255,6 +255,12 @@ namespace Tests
     public static void okButton_HandleClick(object sender, EventArgs e) { Clicks++; }
   }
 
+  public class InstanceHandlers
+  {
+    public int Clicks;
+    public void okButton_HandleClick(object sender, EventArgs e) { Clicks++; }
+  }
+
   public class GuiTests
   {
     [Fact]
@@ -310,6 +316,13 @@ namespace Tests
       checkA.Enabled = false;
       Assert.False(checkB.Enabled);
 
+      // A menu item does not check itself when clicked; its helper turns it over.
+      MenuItem menuShadow = new MenuItem("Shadow");
+      gh.LinkProperty("Shadow", menuShadow);
+      menuShadow.PerformClick();
+      Assert.False(menuShadow.Checked);
+      Assert.False(settings.Shadow);
+
       using (Bitmap bm = new Bitmap(200, 24))
       using (Graphics g = Graphics.FromImage(bm))
       {
@@ -342,6 +355,11 @@ namespace Tests
       eh.RemoveHandlers();
       ok.PerformClick();
       Assert.Equal(1, StaticHandlers.Clicks);
+
+      InstanceHandlers handlers = new InstanceHandlers();
+      new EventHelper(ok, handlers).AddHandlers();
+      ok.PerformClick();
+      Assert.Equal(1, handlers.Clicks);
       form.Close();
     }
 
