@@ -192,22 +192,27 @@ Public Class Gallery
             LI = LV.Items(i)
             GPI = CType(LI.Tag, GalleryPictureInfo)
             im = LV.LargeImageList.Images(LI.ImageIndex)
-            ' Key is the name without extension plus the full path's hash and the rotation. Example:
-            ' C:\Pics\beach.jpg unrotated becomes "beach-<hash>-0.bmp", so same-named files in other
-            ' folders get separate entries.
-            ThumbFile = System.IO.Path.Combine(CachePath, System.IO.Path.GetFileNameWithoutExtension(GPI.Filename)) + "-" + GPI.Filename.GetHashCode.ToString + "-" + GPI.Rotation.ToString + ".bmp"
+            ThumbFile = ThumbnailFilename(CachePath, GPI.Filename, GPI.Rotation)
             If Not (IO.File.Exists(ThumbFile)) Then im.Save(ThumbFile, Imaging.ImageFormat.Bmp)
         Next
     End Sub
     ''' <summary>
-    ''' Must build the same file name as SaveThumbnails. Returns Nothing when there is no cache
-    ''' folder or no file.
+    ''' Key is the name without extension plus the full path's hash and the rotation. Example:
+    ''' C:\Pics\beach.jpg unrotated becomes "beach-&lt;hash&gt;-0.bmp", so same-named files in other
+    ''' folders get separate entries.
+    ''' </summary>
+    Private Shared Function ThumbnailFilename(ByVal CachePath As String, ByVal Target As String, ByVal Rotation As Integer) As String
+        Return System.IO.Path.Combine(CachePath, System.IO.Path.GetFileNameWithoutExtension(Target)) + "-" + Target.GetHashCode().ToString + "-" + Rotation.ToString + ".bmp"
+    End Function
+    ''' <summary>
+    ''' Reads the file that SaveThumbnails wrote. Returns Nothing when there is no cache folder or
+    ''' no file.
     ''' </summary>
     Private Function FindThumbnail(ByVal Pathname As String, ByVal Target As String, Optional ByVal Rotation As Integer = 0) As Bitmap
         Dim result As Bitmap = Nothing
         Dim CachePath As String = System.IO.Path.Combine(Application.StartupPath, Pathname)
         If IO.Directory.Exists(CachePath) Then
-            Dim ThumbFile As String = System.IO.Path.Combine(CachePath, System.IO.Path.GetFileNameWithoutExtension(Target)) + "-" + Target.GetHashCode().ToString + "-" + Rotation.ToString + ".bmp"
+            Dim ThumbFile As String = ThumbnailFilename(CachePath, Target, Rotation)
             Dim im As Image
             If IO.File.Exists(ThumbFile) Then
                 im = Image.FromFile(ThumbFile)
