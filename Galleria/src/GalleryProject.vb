@@ -87,7 +87,7 @@ Public Class GalleryProject
   End Sub
 
   ' Check whether or not a given project is identical to this one
-  Public Function Equals(ByVal CompareObj As Object) As [Boolean]
+  Public Function Equals(ByVal CompareObj As Object) As Boolean
     ' Every Exit Function below returns the function's default value, False. TestEqual is only
     ' reached by the final Return.
     Dim TestEqual As Boolean = False

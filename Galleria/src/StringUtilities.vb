@@ -11,12 +11,12 @@ Public Class StringUtilities
     ''' Strips only the plain space character; tabs and other whitespace stay.
     ''' </summary>
     Public Shared Function RemoveSpaces(ByVal Str As String) As String
-        Dim Idx As Long
+        Dim Idx As Integer
 
         Idx = Str.IndexOf(" ")
 
         Do While (Idx >= 0)
-            Str = Str.Remove(CInt(Idx), 1)
+            Str = Str.Remove(Idx, 1)
             Idx = Str.IndexOf(" ")
         Loop
 

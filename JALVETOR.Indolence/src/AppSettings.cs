@@ -345,7 +345,7 @@ namespace JALVETOR.Indolence
             control.Top = GetInt(current + "Top", control.Top);
             control.Width = GetInt(current + "Width", control.Width);
             control.Height = GetInt(current + "Height", control.Height);
-            control.Visible = GetInt(current + "Visible", control.Visible ? 1 : 0) == 0 ? false : true;
+            control.Visible = GetInt(current + "Visible", control.Visible ? 1 : 0) != 0;
         }
 
         //-------------------------------------------------------------
