@@ -227,20 +227,20 @@ Public Class Gallery
     ''' Deletes both thumbnail caches and regenerates every thumbnail from the picture files.
     ''' </summary>
     Private Sub ClearThumbnailCache()
-        Dim Busy As New ProgressDialog("Clearing stored thumbnails", 2, False)
+        Dim Progress As New ProgressDialog("Clearing stored thumbnails", 2, False)
         Try
             Application.DoEvents()
-            Busy.Show(Me, True)
+            Progress.Show(Me, True)
             If IO.Directory.Exists(System.IO.Path.Combine(Application.StartupPath, "SourceCache")) Then
                 IO.Directory.Delete(System.IO.Path.Combine(Application.StartupPath, "SourceCache"), True)
             End If
-            Busy.Increment()
+            Progress.Increment()
             If IO.Directory.Exists(System.IO.Path.Combine(Application.StartupPath, "SelectedCache")) Then
                 IO.Directory.Delete(System.IO.Path.Combine(Application.StartupPath, "SelectedCache"), True)
             End If
-            Busy.Close()
+            Progress.Close()
         Catch e As IO.IOException
-            Busy.Close()
+            Progress.Close()
             MessageBox.Show(e.Message)
             ' On an IO error the lists are left as they were and are not rebuilt.
             Return
@@ -927,12 +927,12 @@ Public Class Gallery
         If Not (OpenFileDlg.ShowDialog() = DialogResult.OK) Then Return
         Application.DoEvents()
 
-        Dim oldProject As GalleryProject = CType(AppSettings.XmlRead(OpenFileDlg.FileName, _
+        Dim openedProject As GalleryProject = CType(AppSettings.XmlRead(OpenFileDlg.FileName, _
                                                     GetType(GalleryProject)), GalleryProject)
         ' If the file cannot be read, the current project stays loaded.
-        If oldProject Is Nothing Then Return
+        If openedProject Is Nothing Then Return
 
-        Project = oldProject
+        Project = openedProject
         Project.Filename = OpenFileDlg.FileName
         SetCaption()
         ' Suppress the handler so the source list is loaded once, by the next lines.

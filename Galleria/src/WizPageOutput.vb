@@ -54,9 +54,9 @@ Public Class WizPageOutput
     End Sub
 
     Private Sub panel_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles panelSep1.Paint, panelSep2.Paint
-        Dim theSender As Panel = CType(sender, Panel)
+        Dim separator As Panel = CType(sender, Panel)
         ' Each separator's caption comes from its Tag.
-        GuiHelper.DrawBevelLineCaption(e.Graphics, CStr(theSender.Tag), theSender)
+        GuiHelper.DrawBevelLineCaption(e.Graphics, CStr(separator.Tag), separator)
     End Sub
 
 #End Region

@@ -18,20 +18,20 @@ Public Class WizPagePrintGallery
     ''' "My Trip" and an all-symbol title becomes empty.
     ''' </summary>
     Private Sub textName_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles textName.Validating
-        Dim myChar As Char
-        Dim re As String = ""
+        Dim letter As Char
+        Dim title As String = ""
 
-        For Each myChar In textName.Text
-            If Char.IsLetterOrDigit(myChar) Or myChar = " " Then
-                re = re & myChar
+        For Each letter In textName.Text
+            If Char.IsLetterOrDigit(letter) Or letter = " " Then
+                title = title & letter
             End If
         Next
-        textName.Text = re
+        textName.Text = title
     End Sub
 
     Private Sub panel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles panelSep1.Paint, panelSep2.Paint, panelSep3.Paint
-        Dim pn As System.Windows.Forms.Panel = CType(sender, Panel)
+        Dim separator As System.Windows.Forms.Panel = CType(sender, Panel)
         ' Each panel's caption is its designer-set Tag.
-        GuiHelper.DrawBevelLineCaption(e.Graphics, CStr(pn.Tag), pn)
+        GuiHelper.DrawBevelLineCaption(e.Graphics, CStr(separator.Tag), separator)
     End Sub
 End Class

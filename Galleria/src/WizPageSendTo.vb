@@ -20,17 +20,17 @@ Public Class WizPageSendTo
 
     Private Sub textPathname_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles textPathname.Validating
         'Remove non-letter and non-number characters from pathname (except spaces)
-        Dim strLetter As Char
+        Dim letter As Char
         Dim strPath As String = ""
-        For Each strLetter In textPathname.Text()
+        For Each letter In textPathname.Text
             ' Keeps any Unicode letter or digit and plain spaces; punctuation and path separators
             ' are dropped, so "My/Pics!" becomes "MyPics".
-            If Char.IsLetterOrDigit(strLetter) Or strLetter = " " Then
-                strPath = strPath & strLetter
+            If Char.IsLetterOrDigit(letter) Or letter = " " Then
+                strPath = strPath & letter
             End If
         Next
 
-        textPathname.Text() = StringUtilities.FixFilename(strPath, CType(Tag, GalleryProject))
+        textPathname.Text = StringUtilities.FixFilename(strPath, CType(Tag, GalleryProject))
     End Sub
 
 
@@ -39,20 +39,20 @@ Public Class WizPageSendTo
     Private Sub checkToLowercase_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles checkToLowercase.CheckedChanged
         ' Tag must hold the GalleryProject, or this line throws. The flag is stored before the
         ' rewrite below, which gets the same project.
-        Dim properties As GalleryProject = CType(Tag, GalleryProject)
-        properties.ToLowercase = checkToLowercase.Checked
+        Dim project As GalleryProject = CType(Tag, GalleryProject)
+        project.ToLowercase = checkToLowercase.Checked
 
         ' Unchecking leaves the already rewritten pathname as it is.
         If checkToLowercase.Checked Then
 
-            textPathname.Text = StringUtilities.FixFilename(textPathname.Text, CType(Tag, GalleryProject))
+            textPathname.Text = StringUtilities.FixFilename(textPathname.Text, project)
 
         End If
     End Sub
 
     Private Sub panel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles panelSep1.Paint, panelSep2.Paint
-        Dim pgb As Panel = CType(sender, Panel)
-        GuiHelper.DrawBevelLineCaption(e.Graphics, CStr(pgb.Tag), pgb)
+        Dim separator As Panel = CType(sender, Panel)
+        GuiHelper.DrawBevelLineCaption(e.Graphics, CStr(separator.Tag), separator)
     End Sub
 
 End Class

@@ -62,8 +62,8 @@ namespace JALVETOR.Indolence
         public static string WriteToText(object obj)
         {
             MemoryStream ms = new MemoryStream();
-            BinaryFormatter deserializer = new BinaryFormatter();
-            deserializer.Serialize(ms, obj);
+            BinaryFormatter serializer = new BinaryFormatter();
+            serializer.Serialize(ms, obj);
             ms.Close();
 
             return Convert.ToBase64String(ms.ToArray());

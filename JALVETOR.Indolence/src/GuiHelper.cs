@@ -37,20 +37,20 @@ namespace JALVETOR.Indolence
     /// </summary>
     public static void DrawBevelLineCaption(Graphics g, string caption, Control control)
     {
-      int px=8;
-      int py=0;
-      int mx=control.Width-1;
-      int my=control.Height;
-      int mp=control.Height/2;
+      int lead=8;
+      int left=0;
+      int right=control.Width-1;
+      int height=control.Height;
+      int middle=control.Height/2;
       SizeF sz=g.MeasureString(caption, control.Font);
       
-      g.DrawLine(SystemPens.ControlDark, py, mp, py+px, mp);
-      g.DrawLine(SystemPens.ControlLightLight, py, mp+1, py+px, mp+1);
-      g.DrawString(caption, control.Font, SystemBrushes.ControlText, py+px+2, (my-control.Font.Height)/2);
+      g.DrawLine(SystemPens.ControlDark, left, middle, left+lead, middle);
+      g.DrawLine(SystemPens.ControlLightLight, left, middle+1, left+lead, middle+1);
+      g.DrawString(caption, control.Font, SystemBrushes.ControlText, left+lead+2, (height-control.Font.Height)/2);
       // The right line starts 4 pixels past the 8-pixel lead, leaving room for the caption offset
       // of 2.
-      g.DrawLine(SystemPens.ControlDark, py+px+4+sz.Width, mp, mx, mp);
-      g.DrawLine(SystemPens.ControlLightLight, py+px+4+sz.Width, mp+1, mx, mp+1);
+      g.DrawLine(SystemPens.ControlDark, left+lead+4+sz.Width, middle, right, middle);
+      g.DrawLine(SystemPens.ControlLightLight, left+lead+4+sz.Width, middle+1, right, middle+1);
     }
 
     public ComponentHelper Add(Component component)

@@ -265,15 +265,15 @@ namespace JALVETOR.Indolence
         /// </summary>
         public HtmlStreamWriter WriteButton(string url, string img, string tooltip)
         {
-            string preChunk = "border=\"0\" width=\"24\" height=\"24\" hspace=\"4\"";
+            string imgParms = "border=\"0\" width=\"24\" height=\"24\" hspace=\"4\"";
 
             if (tooltip != null)
-                preChunk = string.Format("alt=\"{0}\" {1}", tooltip, preChunk);
+                imgParms = string.Format("alt=\"{0}\" {1}", tooltip, imgParms);
 
             if (url != null)
                 Write("<a href=\"{0}\">",url);
             
-            Write("<img src=\"{0}\" {1}></img>",img, preChunk);
+            Write("<img src=\"{0}\" {1}></img>",img, imgParms);
             
             if( url != null )
                 Write("</a>");
@@ -288,16 +288,16 @@ namespace JALVETOR.Indolence
         /// </summary>
         public HtmlStreamWriter WriteButton(string url, string name, string img, string mouseover, string tooltip)
         {
-            string preChunk = "border=\"0\" width=\"24\" height=\"24\" hspace=\"4\"";
+            string imgParms = "border=\"0\" width=\"24\" height=\"24\" hspace=\"4\"";
             if (tooltip != null)
-                preChunk = string.Format("alt=\"{0}\" {1}", tooltip, preChunk);
+                imgParms = string.Format("alt=\"{0}\" {1}", tooltip, imgParms);
             
             if( url == null )
                 throw new ApplicationException("URL must be provided for mouseover button.");
 
             Write("<a href=\"{0}\" onMouseOver=\"setImg('{1}','{3}')\" onMouseOut=\"setImg('{1}','{2}')\">",
                 url, name, img, mouseover);
-            Write("<img src=\"{0}\" name=\"{1}\" {2}></img>",img, name, preChunk);
+            Write("<img src=\"{0}\" name=\"{1}\" {2}></img>",img, name, imgParms);
             Write("</a>");
             WriteLine();
 
@@ -310,13 +310,13 @@ namespace JALVETOR.Indolence
         /// </summary>
         public HtmlStreamWriter WriteButtonVars(string url, string name, string img, string imgVar, string mouseoverVar, string tooltip)
         {
-            string preChunk = "border=\"0\" width=\"24\" height=\"24\" hspace=\"4\"";
+            string imgParms = "border=\"0\" width=\"24\" height=\"24\" hspace=\"4\"";
             if (tooltip != null)
-                preChunk = string.Format("alt=\"{0}\" {1}", tooltip, preChunk);
+                imgParms = string.Format("alt=\"{0}\" {1}", tooltip, imgParms);
             
             Write("<a href=\"{0}\" onMouseOver=\"setImg('{1}',{3})\" onMouseOut=\"setImg('{1}',{2})\">",
                 url, name, imgVar, mouseoverVar);
-            Write("<img src=\"{0}\" name=\"{1}\" {2}></img>",img, name, preChunk);
+            Write("<img src=\"{0}\" name=\"{1}\" {2}></img>",img, name, imgParms);
             Write("</a>");
             WriteLine();
 
